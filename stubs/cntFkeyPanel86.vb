@@ -19,15 +19,15 @@ Namespace cntFkeyPanel86
         Private mBar As New ProgressBar With {.Name = "pbrFP"}
 
         Public Sub New()
-            Size = New Size(796, 99)
             For i As Integer = 1 To 24
                 Dim n As Integer = i
-                mBtn(i) = New Button With {.Name = "btnF" & i, .TabStop = False, .Font = New Font(Font.FontFamily, 8)}
+                mBtn(i) = New Button With {.Name = "btnF" & i, .TabStop = False}
                 AddHandler mBtn(i).Click, Sub() cntFkey_Down_Chk(n)
                 Controls.Add(mBtn(i))
             Next
             Controls.Add(mMsg)
             Controls.Add(mBar)
+            Size = New Size(796, 99)
             mcntFP_Init()
         End Sub
 
@@ -64,7 +64,7 @@ Namespace cntFkeyPanel86
                     For i As Integer = 1 To 24
                         Dim b As Button = mBtn(i)
                         b.Enabled = mcntFPintF_FUNC(i)
-                        b.Text = If(mcntFPstrB_NAME(i) = "", "", mcntFPstrL_NAME(i).Trim & vbCrLf & mcntFPstrB_NAME(i))
+                        b.Text = If(mcntFPstrB_NAME(i) = "", "", mcntFPstrL_NAME(i).Trim & " " & mcntFPstrB_NAME(i))
                         b.BackColor = If(b.Enabled, mcntFPcolBColor(i), SystemColors.Control)
                         b.ForeColor = mcntFPcolFColor(i)
                     Next

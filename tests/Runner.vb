@@ -30,10 +30,10 @@ Public Module Runner
             psi.EnvironmentVariables("MONO_IOMAP") = "all"
             Dim started As Date = Now
             Dim p As Process = Process.Start(psi)
+            Dim outTask = p.StandardOutput.ReadToEndAsync()
             Dim errTask = p.StandardError.ReadToEndAsync()
-            Dim outText As String = p.StandardOutput.ReadToEnd()
-            If Not p.WaitForExit(240000) Then p.Kill()
-            Dim log As String = outText & errTask.Result
+            If Not p.WaitForExit(180000) Then p.Kill() : p.WaitForExit()
+            Dim log As String = outTask.Result & errTask.Result
             If p.ExitCode = 0 AndAlso log.Contains("#TEST-OK") Then
                 passed += 1
                 Console.WriteLine("PASS {0} ({1:0.0} s)", name, (Now - started).TotalSeconds)

@@ -58,7 +58,7 @@ Public Module Kit
                 If Now > deadline Then
                     failure = "timed out waiting for step: " & q.Peek.Name & " (open: " & String.Join(", ", OpenForms().Select(Function(f) f.GetType.Name & " '" & f.Text & "'")) & ")"
                     q.Clear()
-                    For Each f As Form In OpenForms().Reverse()
+                    For Each f As Form In Enumerable.Reverse(OpenForms())
                         f.Close()
                     Next
                     Exit Sub
@@ -129,6 +129,20 @@ Public Module Kit
                      End If
                  End Sub)
     End Function
+
+    ''' <summary>For a job that ends the process (VB's End): the test passes when the process
+    ''' ends and then the check holds.</summary>
+    Public Sub ExpectEnd(ByVal checkAtEnd As Action)
+        AddHandler AppDomain.CurrentDomain.ProcessExit,
+            Sub()
+                Try
+                    checkAtEnd()
+                    Console.WriteLine("#TEST-OK")
+                Catch ex As Exception
+                    Console.WriteLine(ex.ToString())
+                End Try
+            End Sub
+    End Sub
 
     Public Sub Check(ByVal ok As Boolean, ByVal what As String)
         If Not ok Then Throw New Exception("check failed: " & what)

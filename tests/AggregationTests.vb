@@ -1,0 +1,108 @@
+' The F8 ＣＳＶ job over a small set of movements (the demo products, stores 1-4, the week
+' starting Monday): the ranking and cut per group, the store list, and the slots per colour/size.
+Option Strict On
+Imports System.Text
+Imports PrintRange = Frmプリント範囲.mFrmプリント範囲
+
+Public Class AggregationTests
+
+    ''' <summary>Replaces the movements: "store JAN(last 3 digits) yyyymmdd kind quantity amount".</summary>
+    Private Shared Sub Movements(ByVal ParamArray lines() As String)
+        Dim ds As DataSet = Db()
+        Dim t As DataTable = ds.Tables("IDOU")
+        t.Clear()
+        For Each l As String In lines
+            Dim f() As String = l.Split(" "c)
+            Dim r As DataRow = t.NewRow
+            r("KAISYA") = 1 : r("TENPO") = CInt(f(0)) : r("JAN") = 4900000000000L + CLng(f(1)) : r("HIDUKE") = CInt(f(2))
+            r("KBN") = CInt(f(3)) : r("KOSU") = CDec(f(4)) : r("KINGAKU") = CDec(f(5)) : r("GENKA") = CDec(f(5)) / 2
+            t.Rows.Add(r)
+        Next
+        SaveDb(ds)
+    End Sub
+
+    Private Shared Function Screen() As PrintRange
+        Return Open(Of PrintRange)()
+    End Function
+
+    Private Shared Sub Radio(ByVal name As String)
+        CType(Screen().GetType().GetField(name).GetValue(Screen()), RadioButton).Checked = True
+    End Sub
+
+    ''' <summary>Ticks exactly these stores, sets 基準日付 2026/11/25, 週間, the order (rbn1_1 売上額,
+    ''' rbn1_2 売上数), the unit (rbn3_1 アイテム, rbn3_2 ブランド) and 表示数, and presses F8.</summary>
+    Private Shared Function F8(ByVal stores() As Integer, ByVal order As String, ByVal unit As String, ByVal max As Integer) As TestStep
+        Return S("F8", Function() gbln表示完了 AndAlso Screen() IsNot Nothing,
+                 Sub()
+                     Dim lst As CheckedListBox = Find(Of CheckedListBox)(Screen(), "lst店舗")
+                     For i As Integer = 0 To lst.Items.Count - 1
+                         lst.SetItemChecked(i, stores.Contains(CInt(CStr(lst.Items(i)).Split(" "c)(0))))
+                     Next
+                     Screen().txt日付From.Text = "2026/11/25"
+                     Radio("rbn2_2") : Radio(order) : Radio(unit)
+                     Screen().txtレポートFrom.Text = CStr(max)
+                     Screen().BeginInvoke(New MethodInvoker(Sub() Press(Screen(), Keys.F8)))
+                 End Sub)
+    End Function
+
+    ''' <summary>Saves the CSV as name and, once written, hands over its item rows.</summary>
+    Private Shared Function Csv(ByVal name As String, ByVal got As Action(Of List(Of String()))) As TestStep()
+        Dim file As String = Path.Combine(Kit.Dir, name)
+        Return {SaveAs(file),
+                S("CSV written", Function() IO.File.Exists(file) AndAlso Screen().CntFP.mcntFPstrMsg = "",
+                  Sub() got(IO.File.ReadAllLines(file, Encoding.GetEncoding("Shift_JIS")).Skip(2).Select(Function(l) l.Split(","c)).ToList()))}
+    End Function
+
+    Private Shared Function Quit() As TestStep
+        Return S("F1", Function() True, Sub() Press(Screen(), Keys.F1))
+    End Function
+
+    Private Shared Function Items(ByVal rows As List(Of String())) As String
+        Return String.Join(" ", rows.Select(Function(r) r(0) & ":" & r(2) & "=" & r(8) & "/" & r(9)))
+    End Function
+
+    ' Per maker at most 表示数 items of the week, by amount or by quantity; sales outside the
+    ' week don't count.
+    Public Sub TestRankingAndCutPerGroup()
+        Movements("1 010 20261124 11 1 10000", "1 100 20261125 11 3 9000", "1 220 20261129 11 2 19600",
+                  "1 140 20261123 11 1 8900", "1 010 20261122 11 5 50000", "1 100 20261130 11 9 30000")
+        Dim byAmount, byQuantity As String
+        Run({F8({1}, "rbn1_1", "rbn3_2", 2)}.Concat(Csv("amount.csv", Sub(r) byAmount = Items(r))).
+            Concat({F8({1}, "rbn1_2", "rbn3_2", 2)}).Concat(Csv("quantity.csv", Sub(r) byQuantity = Items(r))).
+            Concat({Quit()}).ToArray())
+        Equal("101:A-3001=2/19600 101:A-1001=1/10000 102:B-2001=1/8900", byAmount, "by 売上額")
+        Equal("101:A-1002=3/9000 101:A-3001=2/19600 102:B-2001=1/8900", byQuantity, "by 売上数")
+    End Sub
+
+    ' The ticked stores limit the movements; none ticked takes every store; a store where nothing
+    ' moved gives message 15.
+    Public Sub TestStoreList()
+        Movements("1 010 20261124 11 1 2900", "2 010 20261125 11 2 5800", "3 020 20261126 11 4 11600")
+        Dim one, all As String
+        Run({F8({2}, "rbn1_1", "rbn3_1", 3)}.Concat(Csv("store2.csv", Sub(r) one = Items(r))).
+            Concat({F8({}, "rbn1_1", "rbn3_1", 3)}).Concat(Csv("all.csv", Sub(r) all = Items(r))).
+            Concat({F8({4}, "rbn1_1", "rbn3_1", 3), CloseMsgBox(), Quit()}).ToArray())
+        Equal("10-1:A-1001=2/5800", one, "store 2")
+        Equal("10-1:A-1001=7/20300", all, "no store ticked")
+        Equal(CStr(Db().Tables("MSG").Select("MSGNO = 15")(0)("MSG")), Messages.Single(), "store 4")
+    End Sub
+
+    ' Per colour/size of the item at the ticked store: purchases up to the base date, the sales of
+    ' the four weeks back from it, the stock over all movements; then the first purchase date and
+    ' the days since it. Store 2's movements stay out.
+    Public Sub TestWeekStockAndPurchaseSlots()
+        Movements("1 010 20261101 1 10 0", "1 010 20261103 7 5 0", "1 010 20261104 11 1 2900",
+                  "1 010 20261110 11 2 5800", "1 010 20261117 11 3 8700", "1 010 20261124 11 4 11600",
+                  "1 010 20261120 8 2 0", "1 010 20261130 7 6 0", "1 010 20261201 11 1 2900",
+                  "1 020 20261105 7 2 0", "1 020 20261129 11 1 2900",
+                  "2 010 20261102 7 9 0", "2 010 20261124 11 7 20300")
+        Dim row As String() = Nothing
+        Run({F8({1}, "rbn1_1", "rbn3_1", 3)}.Concat(Csv("slots.csv", Sub(r) row = r.Single())).Concat({Quit()}).ToArray())
+        Equal("10-1,トップス-Tシャツ,A-1001,ベーシックTシャツ,101,ブランドＡ,2900,綿,5,14500,50", String.Join(",", row.Take(11)), "item")
+        Equal("1,ホワイト,1,S,5,1,2,3,4,12", String.Join(",", row.Skip(11).Take(10)), "slot 1")
+        Equal("1,ホワイト,2,M,2,0,0,0,1,1", String.Join(",", row.Skip(21).Take(10)), "slot 2")
+        Equal("0,,0,,0,0,0,0,0,0", String.Join(",", row.Skip(31).Take(10)), "slot 3")
+        Equal("20261103,23", row(111) & "," & row(112), "first purchase, days")
+    End Sub
+
+End Class
