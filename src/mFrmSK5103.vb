@@ -476,6 +476,8 @@ Partial Public Class mFrmSK5103
 
 
         ' Closing here runs FormClosed, which saves the settings and releases the shared objects.
+        ' The form is enabled first: Mono ignores Close on a disabled form.
+        Me.Enabled = True
         Me.Close() '---'2012.02.22
 
 

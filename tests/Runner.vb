@@ -32,7 +32,7 @@ Public Module Runner
             Dim p As Process = Process.Start(psi)
             Dim outTask = p.StandardOutput.ReadToEndAsync()
             Dim errTask = p.StandardError.ReadToEndAsync()
-            If Not p.WaitForExit(180000) Then p.Kill() : p.WaitForExit()
+            If Not p.WaitForExit(120000) Then p.Kill() : p.WaitForExit()
             Dim log As String = outTask.Result & errTask.Result
             If p.ExitCode = 0 AndAlso log.Contains("#TEST-OK") Then
                 passed += 1

@@ -63,7 +63,16 @@ Public Module Kit
                     Next
                     Exit Sub
                 End If
-                If q.Peek.Ready() Then q.Dequeue().Act()
+                If Not q.Peek.Ready() Then Exit Sub
+                ' Mono's timer doesn't tick while its Tick handler runs, so a step that opens a
+                ' modal window runs from a one-shot timer of its own.
+                Dim st As TestStep = q.Dequeue()
+                Dim once As New Timer With {.Interval = 1}
+                AddHandler once.Tick, Sub()
+                                          once.Stop()
+                                          st.Act()
+                                      End Sub
+                once.Start()
             End Sub
         timer.Start()
         mFrmSK5103.Main()
