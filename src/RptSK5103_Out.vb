@@ -211,7 +211,7 @@ Public Class RptSK5103_Out
             If gintRbn3_Type = 1 Then
                 lblMaker.Text = fncmaker_Nm_Get(.Item("MAKER"))
             Else
-                lblMaker.Text = fncBumon_Nm_Get(mintBumon_M, mintBumon_S)
+                lblMaker.Text = fncBumon_Nm_Get(.Item("BUMON"), mintBumon_S)
             End If
 
 

@@ -63,7 +63,7 @@ Partial Public Class mFrmSK5103
                 SubHINBAN_Get(drNew("MAKER"), CStr(drNew("HINBAN")).Trim)
                 strData = strData & gobjHinban.mudtHINBAN(0).mstrHINBAN_Nm & ","
                 strData = strData & Format(CInt(drNew("BUMON")), "#0") & ","
-                strData = strData & fncBumon_Nm_Get(drNew("BUMON_M"), 0) & ","
+                strData = strData & fncBumon_Nm_Get(drNew("BUMON"), 0) & ","
             End If
             strData = strData & Format(gobjHinban.mudtHINBAN(0).mdecUKIN, "#0") & ","
             strData = strData & fncKIKAK_Nm_Get(drNew("BUMON"), 2, gobjHinban.mudtHINBAN(0).mintKIKAKCD2) & ","

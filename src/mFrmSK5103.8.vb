@@ -262,6 +262,8 @@ Partial Public Class mFrmSK5103
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)
 
         blnRET = FncStdUriage_Get()
+        ' Nothing sold: the empty item list below would keep every item, so go straight to the end.
+        If blnRET = True AndAlso gdtbHinban.Rows.Count = 0 Then GoTo Fncデータ取得実行_Sort
 
         '****************************************************************************
         '-->SK5103共通部分
@@ -492,6 +494,7 @@ Partial Public Class mFrmSK5103
             End With
         End If
 
+Fncデータ取得実行_Sort:
         'プログレスバー進捗度設?
         gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 12
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)
@@ -677,7 +680,7 @@ Partial Public Class mFrmSK5103
                 If CInt(drv売上データ.Item("SSDATE")) = 0 Then
                     drv売上データ.Item("SSDATE") = CInt(drvサブデータ.Item("SSDATE"))
                 Else
-                    If CInt(drv売上データ.Item("SSDATE")) > CInt(drvサブデータ.Item("SSDATE")) Then
+                    If CInt(drv売上データ.Item("SSDATE")) > CInt(drvサブデータ.Item("SSDATE")) AndAlso CInt(drvサブデータ.Item("SSDATE")) <> 0 Then
                         drv売上データ.Item("SSDATE") = CInt(drvサブデータ.Item("SSDATE"))
                     End If
                 End If

@@ -29,16 +29,16 @@ Public Class AggregationTests
         CType(Screen().GetType().GetField(name).GetValue(Screen()), RadioButton).Checked = True
     End Sub
 
-    ''' <summary>Ticks exactly these stores, sets 基準日付 2026/11/25, 週間, the order (rbn1_1 売上額,
+    ''' <summary>Ticks exactly these stores, sets 基準日付 (2026/11/25), 週間, the order (rbn1_1 売上額,
     ''' rbn1_2 売上数), the unit (rbn3_1 アイテム, rbn3_2 ブランド) and 表示数, and presses F8.</summary>
-    Private Shared Function F8(ByVal stores() As Integer, ByVal order As String, ByVal unit As String, ByVal max As Integer) As TestStep
+    Private Shared Function F8(ByVal stores() As Integer, ByVal order As String, ByVal unit As String, ByVal max As Integer, Optional ByVal baseDate As String = "2026/11/25") As TestStep
         Return S("F8", Function() gbln表示完了 AndAlso Screen() IsNot Nothing,
                  Sub()
                      Dim lst As CheckedListBox = Find(Of CheckedListBox)(Screen(), "lst店舗")
                      For i As Integer = 0 To lst.Items.Count - 1
                          lst.SetItemChecked(i, stores.Contains(CInt(CStr(lst.Items(i)).Split(" "c)(0))))
                      Next
-                     Screen().txt日付From.Text = "2026/11/25"
+                     Screen().txt日付From.Text = baseDate
                      Radio("rbn2_2") : Radio(order) : Radio(unit)
                      Screen().txtレポートFrom.Text = CStr(max)
                      Screen().BeginInvoke(New MethodInvoker(Sub() Press(Screen(), Keys.F8)))
@@ -62,46 +62,52 @@ Public Class AggregationTests
     End Function
 
     ' Per maker at most 表示数 items of the week, by amount or by quantity; sales outside the
-    ' week don't count.
+    ' week don't count. The department name stands beside its code.
     Public Sub TestRankingAndCutPerGroup()
         Movements("1 010 20261124 11 1 10000", "1 100 20261125 11 3 9000", "1 220 20261129 11 2 19600",
                   "1 140 20261123 11 1 8900", "1 010 20261122 11 5 50000", "1 100 20261130 11 9 30000")
-        Dim byAmount, byQuantity As String
-        Run({F8({1}, "rbn1_1", "rbn3_2", 2)}.Concat(Csv("amount.csv", Sub(r) byAmount = Items(r))).
+        Dim byAmount, byQuantity, dept As String
+        Run({F8({1}, "rbn1_1", "rbn3_2", 2)}.Concat(Csv("amount.csv", Sub(r)
+                                                                        byAmount = Items(r)
+                                                                        dept = r(0)(4) & ":" & r(0)(5)
+                                                                    End Sub)).
             Concat({F8({1}, "rbn1_2", "rbn3_2", 2)}).Concat(Csv("quantity.csv", Sub(r) byQuantity = Items(r))).
             Concat({Quit()}).ToArray())
         Equal("101:A-3001=2/19600 101:A-1001=1/10000 102:B-2001=1/8900", byAmount, "by 売上額")
         Equal("101:A-1002=3/9000 101:A-3001=2/19600 102:B-2001=1/8900", byQuantity, "by 売上数")
+        Equal("20:ボトムス", dept, "department")
     End Sub
 
     ' The ticked stores limit the movements; none ticked takes every store; a store where nothing
-    ' moved gives message 15.
+    ' moved, or a week where nothing sold, gives message 15.
     Public Sub TestStoreList()
         Movements("1 010 20261124 11 1 2900", "2 010 20261125 11 2 5800", "3 020 20261126 11 4 11600")
         Dim one, all As String
         Run({F8({2}, "rbn1_1", "rbn3_1", 3)}.Concat(Csv("store2.csv", Sub(r) one = Items(r))).
             Concat({F8({}, "rbn1_1", "rbn3_1", 3)}).Concat(Csv("all.csv", Sub(r) all = Items(r))).
-            Concat({F8({4}, "rbn1_1", "rbn3_1", 3), CloseMsgBox(), Quit()}).ToArray())
+            Concat({F8({4}, "rbn1_1", "rbn3_1", 3), CloseMsgBox(), F8({1}, "rbn1_1", "rbn3_1", 3, "2026/12/09"), CloseMsgBox(), Quit()}).ToArray())
         Equal("10-1:A-1001=2/5800", one, "store 2")
         Equal("10-1:A-1001=7/20300", all, "no store ticked")
-        Equal(CStr(Db().Tables("MSG").Select("MSGNO = 15")(0)("MSG")), Messages.Single(), "store 4")
+        Dim msg15 As String = CStr(Db().Tables("MSG").Select("MSGNO = 15")(0)("MSG"))
+        Equal(msg15 & " " & msg15, String.Join(" ", Messages), "store 4, a week without sales")
     End Sub
 
     ' Per colour/size of the item at the ticked store: purchases up to the base date, the sales of
     ' the four weeks back from it, the stock over all movements; then the first purchase date and
-    ' the days since it. Store 2's movements stay out.
+    ' the days since it, which a JAN never purchased doesn't clear. Store 2's movements stay out.
     Public Sub TestWeekStockAndPurchaseSlots()
         Movements("1 010 20261101 1 10 0", "1 010 20261103 7 5 0", "1 010 20261104 11 1 2900",
                   "1 010 20261110 11 2 5800", "1 010 20261117 11 3 8700", "1 010 20261124 11 4 11600",
                   "1 010 20261120 8 2 0", "1 010 20261130 7 6 0", "1 010 20261201 11 1 2900",
-                  "1 020 20261105 7 2 0", "1 020 20261129 11 1 2900",
+                  "1 020 20261105 7 2 0", "1 020 20261129 11 1 2900", "1 030 20261125 11 1 2900",
                   "2 010 20261102 7 9 0", "2 010 20261124 11 7 20300")
         Dim row As String() = Nothing
         Run({F8({1}, "rbn1_1", "rbn3_1", 3)}.Concat(Csv("slots.csv", Sub(r) row = r.Single())).Concat({Quit()}).ToArray())
-        Equal("10-1,トップス-Tシャツ,A-1001,ベーシックTシャツ,101,ブランドＡ,2900,綿,5,14500,50", String.Join(",", row.Take(11)), "item")
+        Equal("10-1,トップス-Tシャツ,A-1001,ベーシックTシャツ,101,ブランドＡ,2900,綿,6,17400,50", String.Join(",", row.Take(11)), "item")
         Equal("1,ホワイト,1,S,5,1,2,3,4,12", String.Join(",", row.Skip(11).Take(10)), "slot 1")
         Equal("1,ホワイト,2,M,2,0,0,0,1,1", String.Join(",", row.Skip(21).Take(10)), "slot 2")
-        Equal("0,,0,,0,0,0,0,0,0", String.Join(",", row.Skip(31).Take(10)), "slot 3")
+        Equal("1,ホワイト,3,L,0,0,0,0,1,-1", String.Join(",", row.Skip(31).Take(10)), "slot 3")
+        Equal("0,,0,,0,0,0,0,0,0", String.Join(",", row.Skip(41).Take(10)), "slot 4")
         Equal("20261103,23", row(111) & "," & row(112), "first purchase, days")
     End Sub
 

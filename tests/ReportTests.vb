@@ -132,12 +132,15 @@ Public Class ReportTests
     End Sub
 
     ' The conditions print in the order of their place on the screen; Ｎｏ. counts the items of
-    ' each group from 1; the period line is the week, or the day with 日次.
+    ' each group from 1; the period line is the week, or the day with 日次; grouped by ブランド,
+    ' each item shows its department.
     Public Sub TestReportRules()
-        Dim week As String = "", day As String = ""
+        Dim week As String = "", day As String = "", brand As String = ""
         Run(Shown(), Key(Keys.F5), Shows(Sub(t) week = t), CloseOnF1(), Closed(),
             S("日次", Function() True, Sub() Screen().rbn2_1.Checked = True),
-            Key(Keys.F5), Shows(Sub(t) day = t), CloseOnF1(), Closed(), Key(Keys.F1))
+            Key(Keys.F5), Shows(Sub(t) day = t), CloseOnF1(), Closed(),
+            S("ブランド", Function() True, Sub() Screen().rbn3_2.Checked = True),
+            Key(Keys.F5), Shows(Sub(t) brand = t), CloseOnF1(), Closed(), Key(Keys.F1))
         Dim names() As String = {"店舗コード", "アイテム", "ブランド", "シーズン", "基準年月", "基準日付", "表示数"}
         Dim places As Integer() = names.Select(Function(c) week.IndexOf(c)).ToArray()
         Check(places.All(Function(p) p >= 0) AndAlso places.SequenceEqual(places.OrderBy(Function(p) p)), "conditions in the order of their place")
@@ -154,6 +157,8 @@ Public Class ReportTests
         Check(groups >= 2 AndAlso most >= 2, "two groups with several items")
         Check(week.Contains("( 対象売上日 : 2026年12月07日 ～ 2026年12月13日 )"), "week")
         Check(day.Contains("( 対象売上日 : 2026年12月10日 )"), "day")
+        Dim dept As String = Regex.Match(brand, "Ｎｏ\.1 +品番 \S+ +\S+ +上代 [\d,]+\s+アイテム:\s+(\S+)").Groups(1).Value
+        Check({"トップス", "ボトムス", "雑貨"}.Contains(dept), "department of an item by ブランド: " & dept)
     End Sub
 
 End Class
