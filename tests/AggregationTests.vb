@@ -61,6 +61,36 @@ Public Class AggregationTests
         Return String.Join(" ", rows.Select(Function(r) r(0) & ":" & r(2) & "=" & r(8) & "/" & r(9)))
     End Function
 
+    ' F8 with the dialog cancelled shows message 21, with a letter in 表示数 message 17; a chosen
+    ' file gets the title line and the 113 column headings, and its folder is kept in the
+    ' settings after F1.
+    Public Sub TestCsvFile()
+        Movements("1 010 20261124 11 1 2900")
+        Dim file As String = Path.Combine(Kit.Dir, "csv", "best.csv")
+        Directory.CreateDirectory(Path.GetDirectoryName(file))
+        Dim lines() As String = Nothing
+        ' The messages the F-key panel's message line showed (the program clears it after F8).
+        Dim shown As New List(Of String)
+        Run(S("screen", Function() gbln表示完了 AndAlso Screen() IsNot Nothing,
+              Sub() AddHandler Find(Of Label)(Screen().CntFP, "lblMsg").TextChanged, Sub(o, e) shown.Add(CType(o, Label).Text)),
+            F8({1}, "rbn1_1", "rbn3_1", 3), SaveAs(Nothing),
+            S("message 21", Function() shown.Contains(Msg(21)), Sub() Screen().txtレポートFrom.Text = "x"),
+            S("F8", Function() True, Sub() Press(Screen(), Keys.F8)),
+            S("message 17", Function() shown.Contains(Msg(17)), Sub() Screen().txtレポートFrom.Text = "3"),
+            S("F8", Function() True, Sub() Screen().BeginInvoke(New MethodInvoker(Sub() Press(Screen(), Keys.F8)))),
+            SaveAs(file),
+            S("message 27", Function() shown.Contains(Msg(27)), Sub() lines = IO.File.ReadAllLines(file, Encoding.GetEncoding("Shift_JIS"))),
+            Quit())
+        Equal("品番別ﾍﾞｽﾄﾗﾝｷﾝｸﾞ(企画)(SK5103)", lines(0), "title line")
+        Equal(113, lines(1).TrimEnd(","c).Split(","c).Length, "headings")
+        Check(lines(1).StartsWith("部門,部門名称,品番,品番名称,メーカー,メーカー名称,上代,素材,実売数,実売額,粗利額,カラー,"), "heading names")
+        Equal(Path.GetDirectoryName(file), Setting("XmlCSV_WRITE_PATHLast"), "folder in the settings")
+    End Sub
+
+    Private Shared Function Msg(ByVal n As Integer) As String
+        Return CStr(Db().Tables("MSG").Select("MSGNO = " & n)(0)("MSG"))
+    End Function
+
     ' Per maker at most 表示数 items of the week, by amount or by quantity; sales outside the
     ' week don't count. The department name stands beside its code.
     Public Sub TestRankingAndCutPerGroup()

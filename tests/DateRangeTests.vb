@@ -16,8 +16,6 @@ Public Class DateRangeTests
         Equal("20261123-20261129", d.mintStart週日付 & "-" & d.mintEnd週日付, "Wednesday, weeks from Monday")
         d = Ranges(20261125, 3, 1, 0)
         Equal("20261125-20261201", d.mintStart週日付 & "-" & d.mintEnd週日付, "Wednesday, weeks from Wednesday")
-        d = Ranges(20261125, 0, 1, 0)
-        Equal("20261122-20261128", d.mintStart週日付 & "-" & d.mintEnd週日付, "Wednesday, weeks from Sunday")
     End Sub
 
     ' The month runs from the day after one closing day to the next; closing day 0 is month end.

@@ -35,7 +35,8 @@ Public Class StartTests
         Check(doc.Root.Element("Xmlレポート").Value.Contains(",表示数 :"), "the layout file holds the default rows")
     End Sub
 
-    ' A layout edited by hand (an item moved, a flag changed) is what the screen shows.
+    ' A layout edited by hand (an item moved, a flag changed, a printer named) is what the screen
+    ' shows.
     Public Sub TestStartReadsEditedLayout()
         Dim main As New mFrmSK5103
         Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
@@ -45,6 +46,7 @@ Public Class StartTests
         Dim layout As String = File.ReadAllText(LayoutFile, enc)
         layout = layout.Replace("表示数 :   ,0001,015,0220,0470", "表示数 :   ,0001,015,0600,0470")
         layout = layout.Replace("仕入先*:     ,0000", "仕入先*:     ,0001")
+        layout = layout.Replace("<Xmlプリンター />", "<Xmlプリンター>PDF</Xmlプリンター>")
         File.WriteAllText(LayoutFile, layout, enc)
         Run(Shown(), S("checks, then F1", Function() True,
             Sub()
@@ -52,6 +54,7 @@ Public Class StartTests
                 Equal(600, frm.gudt項目Data(14).mintPosX, "moved item")
                 Check(frm.txtレポートFrom.Left >= 600, "表示数 box at its new place")
                 Check(frm.txt仕入先From.Visible, "仕入先 shown once its flag is on")
+                Equal("PDF", frm.CntHP.mcntHP_NAME(11), "printer in the header")
                 Press(frm, Keys.F1)
             End Sub))
     End Sub

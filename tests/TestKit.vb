@@ -50,7 +50,7 @@ Public Module Kit
         Application.SetUnhandledExceptionMode(UnhandledExceptionMode.ThrowException)
         Dim q As New Queue(Of TestStep)(steps)
         Dim timer As New Timer With {.Interval = 200}
-        Dim deadline As Date = Now.AddSeconds(120)
+        Dim deadline As Date = Now.AddSeconds(60)
         Dim failure As String = Nothing
         AddHandler timer.Tick,
             Sub()
