@@ -75,6 +75,13 @@ Public Class StartTests
     End Sub
 
     ' A missing settings file or database ends the start with the program's own message.
+    Public Sub TestStartWithoutSettings()
+        File.Delete(SettingsFile)
+        ExpectEnd(Sub() Equal("プログラム開始できませんでした。強制終了いたします。", Messages.Single(), "message"))
+        Run(CloseMsgBox())
+        Throw New Exception("the program went on without its settings")
+    End Sub
+
     Public Sub TestStartWithoutDatabase()
         File.Delete(DbFile)
         ExpectEnd(Sub() Equal("データベースに接続できませんでした。強制終了いたします。", Messages.Single(), "message"))
