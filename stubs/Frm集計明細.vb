@@ -160,9 +160,8 @@ Namespace Frm集計明細
 
         ''' <summary>The aggregation itself; False when the operator stopped it.</summary>
         Private Function Run() As Boolean
-            Dim cfg As New clsCommDB.mclsCommDB With {.mstrPATH = Application.StartupPath}
-            cfg.pfc共通開始()
-            Dim intKaisya As Integer = CInt(cfg.Xml初期設定.Xml会社)
+            Dim cfg As clsCommDB.cls初期設定 = StandIn.MateDB.Settings
+            Dim intKaisya As Integer = CInt(cfg.Xml会社)
             Dim strCo As String = "KAISYA = " & intKaisya
 
             Dim syohn As New Dictionary(Of Long, DataRow)
@@ -176,7 +175,7 @@ Namespace Frm集計明細
             Dim tana As HashSet(Of String) = Nothing
             If gblnTanaJanFlag Then
                 tana = New HashSet(Of String)
-                For Each r As DataRow In StandIn.MateDB.Rows("TANAKAN", strCo & " AND WTENPO = " & CInt(cfg.Xml初期設定.Xml店舗) & " AND TNMTNO = " & CInt(cfg.Xml初期設定.Xml端末))
+                For Each r As DataRow In StandIn.MateDB.Rows("TANAKAN", strCo & " AND WTENPO = " & CInt(cfg.Xml店舗) & " AND TNMTNO = " & CInt(cfg.Xml端末))
                     tana.Add(CStr(r("TENPO")) & "|" & CStr(r("JAN")))
                 Next
             End If

@@ -11,6 +11,8 @@ Namespace StandIn
         Friend Data As DataSet
         ''' <summary>The file the database was loaded from.</summary>
         Friend FileName As String
+        ''' <summary>The settings of the program that opened it (its company, store, terminal).</summary>
+        Friend Settings As clsCommDB.cls初期設定
 
         Friend Function Open(ByVal strFile As String) As Boolean
             If Not IO.File.Exists(strFile) Then Return False

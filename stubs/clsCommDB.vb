@@ -92,6 +92,7 @@ Namespace clsCommDB
         Public Function pfcDBOpen() As Boolean
             Dim strFile As String = Path.Combine(mstrPATH, Xml初期設定.Xmlオラクル & ".xml")
             If Not StandIn.MateDB.Open(strFile) Then Return False
+            StandIn.MateDB.Settings = Xml初期設定
             mcnnMate.ConnectionString = "Data Source=" & Xml初期設定.Xmlオラクル
             Return True
         End Function
