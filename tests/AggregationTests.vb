@@ -87,10 +87,6 @@ Public Class AggregationTests
         Equal(Path.GetDirectoryName(file), Setting("XmlCSV_WRITE_PATHLast"), "folder in the settings")
     End Sub
 
-    Private Shared Function Msg(ByVal n As Integer) As String
-        Return CStr(Db().Tables("MSG").Select("MSGNO = " & n)(0)("MSG"))
-    End Function
-
     ' Per maker at most 表示数 items of the week, by amount or by quantity; sales outside the
     ' week don't count. The department name stands beside its code.
     Public Sub TestRankingAndCutPerGroup()
@@ -118,7 +114,7 @@ Public Class AggregationTests
             Concat({F8({4}, "rbn1_1", "rbn3_1", 3), CloseMsgBox(), F8({1}, "rbn1_1", "rbn3_1", 3, "2026/12/09"), CloseMsgBox(), Quit()}).ToArray())
         Equal("10-1:A-1001=2/5800", one, "store 2")
         Equal("10-1:A-1001=7/20300", all, "no store ticked")
-        Dim msg15 As String = CStr(Db().Tables("MSG").Select("MSGNO = 15")(0)("MSG"))
+        Dim msg15 As String = Msg(15)
         Equal(msg15 & " " & msg15, String.Join(" ", Messages), "store 4, a week without sales")
     End Sub
 

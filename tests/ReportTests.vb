@@ -50,10 +50,6 @@ Public Class ReportTests
         Return S("preview closed", Function() Open(Of mFrmRptPrint)() Is Nothing, Sub() Return)
     End Function
 
-    Private Shared Function Msg(ByVal n As Integer) As String
-        Return CStr(Db().Tables("MSG").Select("MSGNO = " & n)(0)("MSG"))
-    End Function
-
     Private Shared Function Status(ByVal n As Integer) As TestStep
         Dim text As String = Msg(n)
         Return S("message " & n, Function() Screen().CntFP.mcntFPstrMsg = text, Sub() Return)

@@ -100,6 +100,11 @@ Public Module Kit
         m.Invoke(target, New Object() {New KeyEventArgs(key)})
     End Sub
 
+    ''' <summary>The text of message n in the stand-in database.</summary>
+    Public Function Msg(ByVal n As Integer) As String
+        Return CStr(Db().Tables("MSG").Select("MSGNO = " & n)(0)("MSG"))
+    End Function
+
     ''' <summary>The open message box, or Nothing.</summary>
     Public Function MsgBoxForm() As Form
         Return OpenForms().LastOrDefault(Function(f) f.GetType.Name = "MessageBoxForm")
