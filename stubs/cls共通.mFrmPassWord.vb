@@ -24,6 +24,12 @@ Namespace cls共通
             CancelButton = btnCancel
         End Sub
 
+        ' The dialog is shown again and again; typed input goes to the box each time.
+        Protected Overrides Sub OnActivated(ByVal e As EventArgs)
+            MyBase.OnActivated(e)
+            txtPassWord.Select()
+        End Sub
+
         Protected Overrides Sub OnFormClosed(ByVal e As FormClosedEventArgs)
             If DialogResult <> DialogResult.OK OrElse Not Integer.TryParse(txtPassWord.Text, mintPassWord) Then mintPassWord = 0
             txtPassWord.Text = ""
