@@ -51,6 +51,10 @@ Public Class RptSK5103_Out
     Private mintBakSub As Integer = 0
     Private mintBakMaker As Integer = 0
     Private mintMaker As Integer
+    ''' <summary>
+    ''' Stream of the picture shown last, closed when the next record's picture is looked up.
+    ''' </summary>
+    Private mfstrImage As IO.FileStream
 
     ''' <summary>
     ''' Running No. within the current SUB group, shown as Ｎｏ.n on each item.
@@ -393,20 +397,22 @@ Public Class RptSK5103_Out
         ' the control.
         Me.Image.Visible = True
 
+        If mfstrImage IsNot Nothing Then mfstrImage.Close()
+
         If IO.File.Exists(mystrPNGPath) = True Then
             ' Image.FromStream requires its stream to stay open for as long as the image is used.
             ' Disposing the stream here would make the picture fail when it is drawn.
             fstr = New IO.FileStream(mystrPNGPath, IO.FileMode.Open, IO.FileAccess.Read)
             Me.Image.Image = System.Drawing.Image.FromStream(fstr)
-            fstr = Nothing
+            mfstrImage = fstr
         ElseIf IO.File.Exists(mystrBMPPath) = True Then
             fstr2 = New IO.FileStream(mystrBMPPath, IO.FileMode.Open, IO.FileAccess.Read)
             Me.Image.Image = System.Drawing.Image.FromStream(fstr2)
-            fstr2 = Nothing
+            mfstrImage = fstr2
         ElseIf IO.File.Exists(mystrPath) = True Then
             fstr3 = New IO.FileStream(mystrPath, IO.FileMode.Open, IO.FileAccess.Read)
             Me.Image.Image = System.Drawing.Image.FromStream(fstr3)
-            fstr3 = Nothing
+            mfstrImage = fstr3
         Else
             Me.Image.Visible = False
         End If

@@ -469,6 +469,7 @@ Partial Public Class mFrmSK5103
                                 ' for the second layout and 3 after PDF export.
                                 gintPrintType = 1
                                 pfrmPreview.ShowDialog()
+                                pfrmPreview.Dispose()
                                 ' Only one Case runs per call, so the preview form created at the
                                 ' top is shown at most once.
                                 pfrmPreview = Nothing
@@ -502,6 +503,7 @@ Partial Public Class mFrmSK5103
                                 ' before the modal preview takes over the UI thread.
                                 Call .CntFP.Refresh()
                                 pfrmPreview.ShowDialog()
+                                pfrmPreview.Dispose()
                                 pfrmPreview = Nothing
 
                                 With gobjCommDB
@@ -544,6 +546,7 @@ Partial Public Class mFrmSK5103
 
                                     gintPrintType = 3
                                     pfrmPreview.ShowDialog()
+                                    pfrmPreview.Dispose()
                                     pfrmPreview = Nothing
                                 Else
                                     ' Exit Select leaves only the Case. The End With and the final

@@ -372,6 +372,7 @@ Partial Public Class mFrmSK5103
                         If .gudtOutTable_1.Rows.Count <> 0 Then
                             'mFrm集計明細で取得した情報を変換
                             blnRET = FncdtbTable_To_dtbMain_Syori(intID + 1)
+                            If blnRET = False Then Exit For
                         End If
                     Else
                         ' A cancel ends the loop and also skips the returns and cumulative steps.

@@ -265,6 +265,8 @@ Partial Public Class mFrmSK5103
         ' handler takes the title from gudt項目Data(0) and the printer from mXml画面定義.
         mstrCommand = Command()
         Call subXml_画面定義_Read()
+        ' When the layout file can't be read, the form is closed and the shared objects released.
+        If Me.IsDisposed Then Exit Sub
 
         Call gobjSystm.subシステム_Clear_All() ' システムクラスの全変数を初期化する。
 
@@ -303,6 +305,8 @@ Partial Public Class mFrmSK5103
 
     Private Sub FrmSK5103_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
 
+        ' A form closed in Load (the layout file could not be read) shows nothing.
+        If Me.IsDisposed Then Exit Sub
 
         Dim I As Integer
 
@@ -529,6 +533,8 @@ Partial Public Class mFrmSK5103
                 ' The reader may already have been closed above if the conversion threw. Closing a
                 ' StreamReader twice is allowed.
                 fs.Close()
+                ' Mono ignores Close on a disabled form.
+                Me.Enabled = True
                 Me.Close()
                 Exit Sub
             End Try

@@ -59,6 +59,15 @@ Public Class StartTests
             End Sub))
     End Sub
 
+    ' A layout file that can't be read: message 90, then the program closes, without a crash in
+    ' the rest of the start.
+    Public Sub TestStartWithUnreadableLayout()
+        File.WriteAllText(LayoutFile, "<XmlData>")
+        Run(CloseMsgBox())
+        Equal(Msg(90), Messages.Single(), "message")
+        Check(gobjCommDB Is Nothing, "the program closed")
+    End Sub
+
     ' F1 ends the program and writes the staff, the staff level and the last CSV folder back.
     Public Sub TestExitWritesSettings()
         Run(Shown(), S("F1", Function() True,
