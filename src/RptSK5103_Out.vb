@@ -76,8 +76,8 @@ Public Class RptSK5103_Out
         Dim mystrbrand As String
         Dim mintS As Integer
 
-        Title = Replace(gFrmプリント範囲.gudt項目Data(6).mstrName, "*", "")
-        Brand = Replace(gFrmプリント範囲.gudt項目Data(8).mstrName, "*", "")
+        Title = Replace(gFrmプリント範囲.gudt項目Data(C_部門).mstrName, "*", "")
+        Brand = Replace(gFrmプリント範囲.gudt項目Data(C_メーカー).mstrName, "*", "")
         mystrbrand = ""
         mstrbrand = ""
         mintS = 2
@@ -949,7 +949,7 @@ Public Class RptSK5103_Out
         dtbtitle = Nothing
         Dim i As Integer
 
-        i = 2
+        i = C_ラジオ2
         ' Radio group 2 prints in lbl11, group 1 in lbl12 and group 3 in lbl13, each only when its
         ' flag is cnst印字するとき. A choice outside 1 to 8 makes the label visible but leaves its
         ' layout text unchanged.
@@ -976,7 +976,7 @@ Public Class RptSK5103_Out
         End If
 
         '店舗選択時
-        i = 1
+        i = C_ラジオ1
         If gudtラジオボックス項目Data(i).mintFlag = cnst印字するとき Then
             lbl12.Visible = True
             Select Case gintRbn1_Type
@@ -1000,7 +1000,7 @@ Public Class RptSK5103_Out
         End If
 
         '分類選択時
-        i = 3
+        i = C_ラジオ3
         If gudtラジオボックス項目Data(i).mintFlag = cnst印字するとき Then
             lbl13.Visible = True
             Select Case gintRbn3_Type

@@ -84,7 +84,7 @@ Partial Public Class mFrmSK5103
 
 
             '項目：店舗
-            If gudt項目Data(1).mintFlag <> 0 Then
+            If gudt項目Data(C_店舗).mintFlag <> 0 Then
 
                 ' 99999 means no fixed processing store is set, so the store range or list comes
                 ' from the print-range screen. Any other value pins the filter to that one store,
@@ -93,7 +93,7 @@ Partial Public Class mFrmSK5103
 
                     ' Flag 10 or 11 means stores were picked one by one on the store selection
                     ' screen, so a list of codes is passed instead of a From–To range.
-                    If gudt項目Data(1).mintFlag = 10 Or gudt項目Data(1).mintFlag = 11 Then
+                    If gudt項目Data(C_店舗).mintFlag = 10 Or gudt項目Data(C_店舗).mintFlag = 11 Then
                         Call sub店舗_範囲_To_集計()
 
                     Else
@@ -120,14 +120,14 @@ Partial Public Class mFrmSK5103
             End If
 
             '項目：大分類
-            If gudt項目Data(4).mintFlag = 1 Then
+            If gudt項目Data(C_大分).mintFlag = 1 Then
 
                 If (CLng(gFrmプリント範囲.txt大分類From.Text) = 0) And (CLng(gFrmプリント範囲.txt大分類To.Text) >= 9999) Then
                 Else
                     .gPara基本(4).blnWhereFlag = True
                     ' With mintToTxtFlag 1 both boxes form the range. Otherwise only From is used
                     ' and the range collapses to one value, e.g. From 120 gives 120 to 120.
-                    If gudt項目Data(4).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_大分).mintToTxtFlag = 1 Then
                         .gPara基本(4).lngFrom = CLng(gFrmプリント範囲.txt大分類From.Text)
                         .gPara基本(4).lngTo = CLng(gFrmプリント範囲.txt大分類To.Text)
                     Else
@@ -139,12 +139,12 @@ Partial Public Class mFrmSK5103
             End If
 
             '項目：分類
-            If gudt項目Data(5).mintFlag = 1 Then
+            If gudt項目Data(C_分類).mintFlag = 1 Then
 
                 If (CLng(gFrmプリント範囲.txt分類From.Text) = 0) And (CLng(gFrmプリント範囲.txt分類To.Text) >= 9999) Then
                 Else
                     .gPara基本(5).blnWhereFlag = True
-                    If gudt項目Data(5).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_分類).mintToTxtFlag = 1 Then
                         .gPara基本(5).lngFrom = CLng(gFrmプリント範囲.txt分類From.Text)
                         .gPara基本(5).lngTo = CLng(gFrmプリント範囲.txt分類To.Text)
                     Else
@@ -156,10 +156,10 @@ Partial Public Class mFrmSK5103
             End If
 
             '項目：部門
-            If gudt項目Data(6).mintFlag <> 0 Then
+            If gudt項目Data(C_部門).mintFlag <> 0 Then
 
                 ' Same list-or-range split as for stores, using the department selection screen.
-                If gudt項目Data(6).mintFlag = 10 Or gudt項目Data(6).mintFlag = 11 Then
+                If gudt項目Data(C_部門).mintFlag = 10 Or gudt項目Data(C_部門).mintFlag = 11 Then
                     Call sub部門_範囲_To_集計()
 
                 Else
@@ -168,7 +168,7 @@ Partial Public Class mFrmSK5103
                     If (CLng(gFrmプリント範囲.txt部門From.Text) = 0) And (CLng(gFrmプリント範囲.txt部門To.Text) >= 9999) Then
                     Else
                         .gPara基本(6).blnWhereFlag = True
-                        If gudt項目Data(6).mintToTxtFlag = 1 Then
+                        If gudt項目Data(C_部門).mintToTxtFlag = 1 Then
                             .gPara基本(6).lngFrom = CLng(gFrmプリント範囲.txt部門From.Text)
                             .gPara基本(6).lngTo = CLng(gFrmプリント範囲.txt部門To.Text)
                         Else
@@ -184,9 +184,9 @@ Partial Public Class mFrmSK5103
 
 
             '項目：仕入先
-            If gudt項目Data(7).mintFlag <> 0 Then
+            If gudt項目Data(C_仕入先).mintFlag <> 0 Then
 
-                If gudt項目Data(7).mintFlag = 10 Or gudt項目Data(7).mintFlag = 11 Then
+                If gudt項目Data(C_仕入先).mintFlag = 10 Or gudt項目Data(C_仕入先).mintFlag = 11 Then
                     Call sub仕入先_範囲_To_集計()
 
                 Else
@@ -195,7 +195,7 @@ Partial Public Class mFrmSK5103
                     If (CLng(gFrmプリント範囲.txt仕入先From.Text) = 0) And (CLng(gFrmプリント範囲.txt仕入先To.Text) >= 999999) Then
                     Else
                         .gPara基本(7).blnWhereFlag = True
-                        If gudt項目Data(7).mintToTxtFlag = 1 Then
+                        If gudt項目Data(C_仕入先).mintToTxtFlag = 1 Then
                             .gPara基本(7).lngFrom = CLng(gFrmプリント範囲.txt仕入先From.Text)
                             .gPara基本(7).lngTo = CLng(gFrmプリント範囲.txt仕入先To.Text)
                         Else
@@ -211,9 +211,9 @@ Partial Public Class mFrmSK5103
 
 
             '項目：メーカー
-            If gudt項目Data(8).mintFlag <> 0 Then
+            If gudt項目Data(C_メーカー).mintFlag <> 0 Then
 
-                If gudt項目Data(8).mintFlag = 10 Or gudt項目Data(8).mintFlag = 11 Then
+                If gudt項目Data(C_メーカー).mintFlag = 10 Or gudt項目Data(C_メーカー).mintFlag = 11 Then
                     Call subメーカー_範囲_To_集計()
 
                 Else
@@ -221,7 +221,7 @@ Partial Public Class mFrmSK5103
                     If (CLng(gFrmプリント範囲.txtメーカーFrom.Text) = 0) And (CLng(gFrmプリント範囲.txtメーカーTo.Text) >= 999999999) Then
                     Else
                         .gPara基本(8).blnWhereFlag = True
-                        If gudt項目Data(8).mintToTxtFlag = 1 Then
+                        If gudt項目Data(C_メーカー).mintToTxtFlag = 1 Then
                             .gPara基本(8).lngFrom = CLng(gFrmプリント範囲.txtメーカーFrom.Text)
                             .gPara基本(8).lngTo = CLng(gFrmプリント範囲.txtメーカーTo.Text)
                         Else
@@ -235,7 +235,7 @@ Partial Public Class mFrmSK5103
             End If
 
             '項目：クラス
-            If gudt項目Data(12).mintFlag = 1 Then
+            If gudt項目Data(C_クラス).mintFlag = 1 Then
 
                 If (CLng(gFrmプリント範囲.txtクラスFrom.Text) = 0) And (CLng(gFrmプリント範囲.txtクラスTo.Text) >= 9999) Then
 
@@ -244,7 +244,7 @@ Partial Public Class mFrmSK5103
                     ' 9 to 10, customer 10 to 12, consignment 13 to 19, register 15 to 20, item
                     ' number 16 to 26, colour 17 to 27, size 18 to 28 and season 19 to 29.
                     .gPara基本(9).blnWhereFlag = True
-                    If gudt項目Data(12).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_クラス).mintToTxtFlag = 1 Then
                         .gPara基本(9).lngFrom = CLng(gFrmプリント範囲.txtクラスFrom.Text)
                         .gPara基本(9).lngTo = CLng(gFrmプリント範囲.txtクラスTo.Text)
                     Else
@@ -258,13 +258,13 @@ Partial Public Class mFrmSK5103
 
 
             '項目：商品(得意先商品/標準商品)
-            If gudt項目Data(9).mintFlag <> 0 Then
+            If gudt項目Data(C_商品).mintFlag <> 0 Then
 
                 ' The 13-digit bound is beyond Integer, so these values are read with CLng.
                 If (CLng(gFrmプリント範囲.txt商品From.Text) = 0) And (CLng(gFrmプリント範囲.txt商品To.Text) >= 9999999999999) Then
                 Else
                     .gPara基本(10).blnWhereFlag = True
-                    If gudt項目Data(9).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_商品).mintToTxtFlag = 1 Then
                         .gPara基本(10).lngFrom = CLng(gFrmプリント範囲.txt商品From.Text)
                         .gPara基本(10).lngTo = CLng(gFrmプリント範囲.txt商品To.Text)
                     Else
@@ -276,12 +276,12 @@ Partial Public Class mFrmSK5103
             End If
 
             '項目：担当者
-            If gudt項目Data(11).mintFlag = 1 Then
+            If gudt項目Data(C_担当者).mintFlag = 1 Then
 
                 If (CLng(gFrmプリント範囲.txt担当者From.Text) = 0) And (CLng(gFrmプリント範囲.txt担当者To.Text) >= 9999999999999) Then
                 Else
                     .gPara基本(11).blnWhereFlag = True
-                    If gudt項目Data(11).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_担当者).mintToTxtFlag = 1 Then
                         .gPara基本(11).lngFrom = CLng(gFrmプリント範囲.txt担当者From.Text)
                         .gPara基本(11).lngTo = CLng(gFrmプリント範囲.txt担当者To.Text)
                     Else
@@ -294,12 +294,12 @@ Partial Public Class mFrmSK5103
             End If
 
             '項目：得意先
-            If gudt項目Data(10).mintFlag = 1 Then
+            If gudt項目Data(C_得意先).mintFlag = 1 Then
 
                 If (CLng(gFrmプリント範囲.txt得意先From.Text) = 0) And (CLng(gFrmプリント範囲.txt得意先To.Text) >= 9999999999999) Then
                 Else
                     .gPara基本(12).blnWhereFlag = True
-                    If gudt項目Data(10).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_得意先).mintToTxtFlag = 1 Then
                         .gPara基本(12).lngFrom = CLng(gFrmプリント範囲.txt得意先From.Text)
                         .gPara基本(12).lngTo = CLng(gFrmプリント範囲.txt得意先To.Text)
                     Else
@@ -312,14 +312,14 @@ Partial Public Class mFrmSK5103
             End If
 
             '項目：委託(入荷区分)
-            If gudt項目Data(13).mintFlag = 1 Then
+            If gudt項目Data(C_委託).mintFlag = 1 Then
 
                 ' Only a To of exactly 999999999 counts as the open range here. The other items
                 ' accept any To at or above their bound.
                 If (CLng(gFrmプリント範囲.txt委託From.Text) = 0) And (CLng(gFrmプリント範囲.txt委託To.Text) = 999999999) Then
                 Else
                     .gPara基本(19).blnWhereFlag = True
-                    If gudt項目Data(13).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_委託).mintToTxtFlag = 1 Then
                         .gPara基本(19).lngFrom = CLng(gFrmプリント範囲.txt委託From.Text)
                         .gPara基本(19).lngTo = CLng(gFrmプリント範囲.txt委託To.Text)
                     Else
@@ -331,13 +331,13 @@ Partial Public Class mFrmSK5103
             End If
 
             '項目：レジ
-            If gudt項目Data(15).mintFlag = 1 Then
+            If gudt項目Data(C_レジ).mintFlag = 1 Then
 
                 If (CLng(gFrmプリント範囲.txtレジFrom.Text) = 0) And (CLng(gFrmプリント範囲.txtレジTo.Text) >= 9999) Then
 
                 Else
                     .gPara基本(20).blnWhereFlag = True
-                    If gudt項目Data(15).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_レジ).mintToTxtFlag = 1 Then
                         .gPara基本(20).lngFrom = CLng(gFrmプリント範囲.txtレジFrom.Text)
                         .gPara基本(20).lngTo = CLng(gFrmプリント範囲.txtレジTo.Text)
                     Else
@@ -351,7 +351,7 @@ Partial Public Class mFrmSK5103
 
 
             '項目：品番
-            If gudt項目Data(16).mintFlag = 1 Then
+            If gudt項目Data(C_品番).mintFlag = 1 Then
 
                 ' Item numbers are compared as text. A blank From with a To sorting at or after
                 ' fifteen z characters means no condition. The values go to gstrHINBANFrom/To
@@ -359,7 +359,7 @@ Partial Public Class mFrmSK5103
                 If (gFrmプリント範囲.txt品番From.Text.Trim = "") And (gFrmプリント範囲.txt品番to.Text >= "zzzzzzzzzzzzzzz") Then
                 Else
                     .gPara基本(26).blnWhereFlag = True
-                    If gudt項目Data(16).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_品番).mintToTxtFlag = 1 Then
 
                         .gstrHINBANFrom = gFrmプリント範囲.txt品番From.Text
                         .gstrHINBANTo = gFrmプリント範囲.txt品番to.Text
@@ -375,12 +375,12 @@ Partial Public Class mFrmSK5103
 
 
             '項目：色
-            If gudt項目Data(17).mintFlag = 1 Then
+            If gudt項目Data(C_カラー).mintFlag = 1 Then
 
                 If (CLng(gFrmプリント範囲.txtカラーFrom.Text) = 0) And (CLng(gFrmプリント範囲.txtカラーTo.Text) >= 999) Then
                 Else
                     .gPara基本(27).blnWhereFlag = True
-                    If gudt項目Data(17).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_カラー).mintToTxtFlag = 1 Then
                         .gPara基本(27).lngFrom = CLng(gFrmプリント範囲.txtカラーFrom.Text)
                         .gPara基本(27).lngTo = CLng(gFrmプリント範囲.txtカラーTo.Text)
                     Else
@@ -391,12 +391,12 @@ Partial Public Class mFrmSK5103
             End If
 
             '項目：サイズ 
-            If gudt項目Data(18).mintFlag = 1 Then
+            If gudt項目Data(C_サイズ).mintFlag = 1 Then
 
                 If (CLng(gFrmプリント範囲.txtサイズFrom.Text) = 0) And (CLng(gFrmプリント範囲.txtサイズTo.Text) >= 999) Then
                 Else
                     .gPara基本(28).blnWhereFlag = True
-                    If gudt項目Data(18).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_サイズ).mintToTxtFlag = 1 Then
                         .gPara基本(28).lngFrom = CLng(gFrmプリント範囲.txtサイズFrom.Text)
                         .gPara基本(28).lngTo = CLng(gFrmプリント範囲.txtサイズTo.Text)
                     Else
@@ -407,9 +407,9 @@ Partial Public Class mFrmSK5103
             End If
 
             '項目：季節
-            If gudt項目Data(19).mintFlag <> 0 Then
+            If gudt項目Data(C_季節).mintFlag <> 0 Then
 
-                If gudt項目Data(19).mintFlag = 10 Or gudt項目Data(19).mintFlag = 11 Then
+                If gudt項目Data(C_季節).mintFlag = 10 Or gudt項目Data(C_季節).mintFlag = 11 Then
                     Call sub季節_範囲_To_集計()
 
                 Else
@@ -417,7 +417,7 @@ Partial Public Class mFrmSK5103
                     If (CLng(gFrmプリント範囲.txt季節From.Text) = 0) And (CLng(gFrmプリント範囲.txt季節To.Text) >= 999) Then
                     Else
                         .gPara基本(29).blnWhereFlag = True
-                        If gudt項目Data(19).mintToTxtFlag = 1 Then
+                        If gudt項目Data(C_季節).mintToTxtFlag = 1 Then
                             .gPara基本(29).lngFrom = CLng(gFrmプリント範囲.txt季節From.Text)
                             .gPara基本(29).lngTo = CLng(gFrmプリント範囲.txt季節To.Text)
                         Else

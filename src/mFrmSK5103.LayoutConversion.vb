@@ -124,102 +124,102 @@ Partial Public Class mFrmSK5103
 
         '店舗
         strXmlData = Split(mXml画面定義.Xml店舗, ",")
-        sub各項目定義変換処理(strXmlData, 1)
+        sub各項目定義変換処理(strXmlData, C_店舗)
         '年月
         strXmlData = Split(mXml画面定義.Xml年月, ",")
-        sub各項目定義変換処理(strXmlData, 2)
+        sub各項目定義変換処理(strXmlData, C_年月)
         '日付
         strXmlData = Split(mXml画面定義.Xml日付, ",")
-        sub各項目定義変換処理(strXmlData, 3)
+        sub各項目定義変換処理(strXmlData, C_日付)
 
         '大分類
         strXmlData = Split(mXml画面定義.Xml大分類, ",")
-        sub各項目定義変換処理(strXmlData, 4)
+        sub各項目定義変換処理(strXmlData, C_大分)
         '分類
         strXmlData = Split(mXml画面定義.Xml分類, ",")
-        sub各項目定義変換処理(strXmlData, 5)
+        sub各項目定義変換処理(strXmlData, C_分類)
         '部門
         strXmlData = Split(mXml画面定義.Xml部門, ",")
-        sub各項目定義変換処理(strXmlData, 6)
+        sub各項目定義変換処理(strXmlData, C_部門)
         '仕入先
         strXmlData = Split(mXml画面定義.Xml仕入先, ",")
-        sub各項目定義変換処理(strXmlData, 7)
+        sub各項目定義変換処理(strXmlData, C_仕入先)
         'メーカー
         strXmlData = Split(mXml画面定義.Xmlメーカー, ",")
-        sub各項目定義変換処理(strXmlData, 8)
+        sub各項目定義変換処理(strXmlData, C_メーカー)
         'SNAME
         strXmlData = Split(mXml画面定義.Xml商品, ",")
-        sub各項目定義変換処理(strXmlData, 9)
+        sub各項目定義変換処理(strXmlData, C_商品)
         '得意先
         strXmlData = Split(mXml画面定義.Xml得意先, ",")
-        sub各項目定義変換処理(strXmlData, 10)
+        sub各項目定義変換処理(strXmlData, C_得意先)
         '担当者
         strXmlData = Split(mXml画面定義.Xml担当者, ",")
-        sub各項目定義変換処理(strXmlData, 11)
+        sub各項目定義変換処理(strXmlData, C_担当者)
         'クラス
         strXmlData = Split(mXml画面定義.Xmlクラス, ",")
-        sub各項目定義変換処理(strXmlData, 12)
+        sub各項目定義変換処理(strXmlData, C_クラス)
         '委託
         strXmlData = Split(mXml画面定義.Xml委託, ",")
-        sub各項目定義変換処理(strXmlData, 13)
+        sub各項目定義変換処理(strXmlData, C_委託)
         'レポートno
         strXmlData = Split(mXml画面定義.Xmlレポート, ",")
-        sub各項目定義変換処理(strXmlData, 14)
+        sub各項目定義変換処理(strXmlData, C_レポート)
         'レジ
         strXmlData = Split(mXml画面定義.Xmlレジ, ",")
-        sub各項目定義変換処理(strXmlData, 15)
+        sub各項目定義変換処理(strXmlData, C_レジ)
         '品番
         strXmlData = Split(mXml画面定義.Xml品番, ",")
-        sub各項目定義変換処理(strXmlData, 16)
+        sub各項目定義変換処理(strXmlData, C_品番)
         'カラー
         strXmlData = Split(mXml画面定義.Xmlカラー, ",")
-        sub各項目定義変換処理(strXmlData, 17)
+        sub各項目定義変換処理(strXmlData, C_カラー)
         'サイズ
         strXmlData = Split(mXml画面定義.Xmlサイズ, ",")
-        sub各項目定義変換処理(strXmlData, 18)
+        sub各項目定義変換処理(strXmlData, C_サイズ)
 
         '季節
         strXmlData = Split(mXml画面定義.Xml季節, ",")
-        sub各項目定義変換処理(strXmlData, 19)
+        sub各項目定義変換処理(strXmlData, C_季節)
         '年月日
         strXmlData = Split(mXml画面定義.Xml年月日, ",")
-        sub各項目定義変換処理(strXmlData, 20)
+        sub各項目定義変換処理(strXmlData, C_年月日)
         '年月日
         strXmlData = Split(mXml画面定義.Xml年月日２, ",")
-        sub各項目定義変換処理(strXmlData, 21)
+        sub各項目定義変換処理(strXmlData, C_年月日２)
         '年月日
         strXmlData = Split(mXml画面定義.Xml年月日３, ",")
-        sub各項目定義変換処理(strXmlData, 22)
+        sub各項目定義変換処理(strXmlData, C_年月日３)
         '年月日
         strXmlData = Split(mXml画面定義.Xml年月日４, ",")
-        sub各項目定義変換処理(strXmlData, 23)
+        sub各項目定義変換処理(strXmlData, C_年月日４)
 
         'チェックボックス１
         strXmlData = Split(mXml画面定義.Xmlチェック1, ",")
-        subチェックボックス定義変換処理(strXmlData, 1)
+        subチェックボックス定義変換処理(strXmlData, C_チェック1)
         'チェックボックス２
         strXmlData = Split(mXml画面定義.Xmlチェック2, ",")
-        subチェックボックス定義変換処理(strXmlData, 2)
+        subチェックボックス定義変換処理(strXmlData, C_チェック2)
 
         'ラジオボックス１
         strXmlData = Split(mXml画面定義.Xmlラジオ1, ",")
-        subラジオボックス定義変換処理(strXmlData, 1)
+        subラジオボックス定義変換処理(strXmlData, C_ラジオ1)
         'ラジオボックス２
         strXmlData = Split(mXml画面定義.Xmlラジオ2, ",")
-        subラジオボックス定義変換処理(strXmlData, 2)
+        subラジオボックス定義変換処理(strXmlData, C_ラジオ2)
         'ラジオボックス３
         strXmlData = Split(mXml画面定義.Xmlラジオ3, ",")
-        subラジオボックス定義変換処理(strXmlData, 3)
+        subラジオボックス定義変換処理(strXmlData, C_ラジオ3)
 
         '帳票のヘッダー
         strXmlData = Split(mXml画面定義.Xml帳票ヘッダーA, ",")
-        sub帳票ヘッダー項目定義変換処理(strXmlData, 1)
+        sub帳票ヘッダー項目定義変換処理(strXmlData, C_ヘッダー1)
         strXmlData = Split(mXml画面定義.Xml帳票ヘッダーB, ",")
-        sub帳票ヘッダー項目定義変換処理(strXmlData, 2)
+        sub帳票ヘッダー項目定義変換処理(strXmlData, C_ヘッダー2)
         strXmlData = Split(mXml画面定義.Xml帳票ヘッダーC, ",")
-        sub帳票ヘッダー項目定義変換処理(strXmlData, 3)
+        sub帳票ヘッダー項目定義変換処理(strXmlData, C_ヘッダー3)
         strXmlData = Split(mXml画面定義.Xml帳票ヘッダーD, ",")
-        sub帳票ヘッダー項目定義変換処理(strXmlData, 4)
+        sub帳票ヘッダー項目定義変換処理(strXmlData, C_ヘッダー4)
 
         ' The default layout stores an empty printer name.
         gstrPrinterNm = mXml画面定義.Xmlプリンター

@@ -39,7 +39,7 @@ Partial Public Class mFrmSK5103
         End If
         ' Item 16 keeps its range as strings, and only its To value is trimmed. Every other item
         ' converts columns 13 and 14 to numbers.
-        If intI = 16 Then
+        If intI = C_品番 Then
             gudt項目Data(iintI).mstrInitFrom = strData(13)
             gudt項目Data(iintI).mstrInitTo = strData(14).Trim
         Else
@@ -286,7 +286,7 @@ Partial Public Class mFrmSK5103
             ' printable. Otherwise the store free-choice list is built and focus starts at the
             ' date.
             If gintIni処理店舗 = 99999 Then
-                If .gudt項目Data(1).mintFlag = 1 Then
+                If .gudt項目Data(C_店舗).mintFlag = 1 Then
                     .txt店舗From.Focus()
                 Else
                     .txt年月日From.Focus()
@@ -727,7 +727,7 @@ FncStdUriage_Get_EXIT:
         End If
 
         ' All column names come from header definition row 2.
-        intFlgNO = 2
+        intFlgNO = C_ヘッダー2
         ' Type 1 orders the key columns as store, department, supplier; other types reverse this
         ' to supplier, department, store. The item rows must use the same order, or values land
         ' under the wrong names.

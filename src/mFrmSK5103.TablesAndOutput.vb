@@ -425,10 +425,10 @@ Partial Public Class mFrmSK5103
             ' e selects the action: 17 opens settings, 1 closes, 5 and 6 preview the two layouts,
             ' 7 exports a PDF and then previews it, and 8 writes CSV. Any other value does only
             ' the reset above.
-            Select Case (e)
+            Select Case e
                 '----------------------------------------
                 '設定画面表示
-                Case (17)
+                Case C_F設定
 
                     pfrmSetting = New FrmSK5103_設定
                     ' ShowDialog blocks until the settings form is closed, so the redraw below
@@ -440,7 +440,7 @@ Partial Public Class mFrmSK5103
 
                     '----------------------------------------
                     '終了
-                Case (1)
+                Case C_F終了
 
                     ' The value is copied out of the print-range form before it is closed, so it
                     ' is still available afterwards.
@@ -452,7 +452,7 @@ Partial Public Class mFrmSK5103
 
                     '----------------------------------------
                     '帳票１
-                Case (5)
+                Case C_F印刷
 
                     ' Output goes through three gates in order: the condition check, the data
                     ' fetch, and a non-empty gdtbMain. If any gate fails, no preview opens.
@@ -479,7 +479,7 @@ Partial Public Class mFrmSK5103
 
                     '----------------------------------------
                     '帳票２
-                Case (6)
+                Case C_F即印刷
 
                     If fnc実行条件チェック() = True Then
                         If Fncデータ取得実行() = True Then
@@ -519,7 +519,7 @@ Partial Public Class mFrmSK5103
 
                     '-----------------------------------
                     'ＰＤＦ出力
-                Case 7
+                Case C_FＰＤＦ
 
                     Dim intRtn As Integer
 
@@ -568,7 +568,7 @@ Partial Public Class mFrmSK5103
 
                     '----------------------------------------
                     'ＣＳＶ出力
-                Case (8)
+                Case C_FＣＳＶ
 
                     If fnc実行条件チェック() = True Then
                         If Fncデータ取得実行() = True Then

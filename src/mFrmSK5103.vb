@@ -373,67 +373,67 @@ Partial Public Class mFrmSK5103
         gFRM_Out.CntFP.mcntFP_Init()
 
         gFRM_Out.CntFP.mcntFPintF_FUNC(0) = True
-        gFRM_Out.CntFP.mcntFPintF_FUNC(1) = True
-        gFRM_Out.CntFP.mcntFPstrL_NAME(1) = "F1"
-        gFRM_Out.CntFP.mcntFPstrB_NAME(1) = "終了"
+        gFRM_Out.CntFP.mcntFPintF_FUNC(C_F終了) = True
+        gFRM_Out.CntFP.mcntFPstrL_NAME(C_F終了) = "F1"
+        gFRM_Out.CntFP.mcntFPstrB_NAME(C_F終了) = "終了"
 
-        gFRM_Out.CntFP.mcntFPcolBColor(1) = Color.LightCoral
-        gFRM_Out.CntFP.mcntFPcolFColor(1) = Color.Black         '2013.05.13
-        gFRM_Out.CntFP.mcntFPintF_FUNC(3) = False
-        gFRM_Out.CntFP.mcntFPstrL_NAME(3) = "F3"
-        gFRM_Out.CntFP.mcntFPstrB_NAME(3) = "中止"
+        gFRM_Out.CntFP.mcntFPcolBColor(C_F終了) = Color.LightCoral
+        gFRM_Out.CntFP.mcntFPcolFColor(C_F終了) = Color.Black         '2013.05.13
+        gFRM_Out.CntFP.mcntFPintF_FUNC(C_F中止) = False
+        gFRM_Out.CntFP.mcntFPstrL_NAME(C_F中止) = "F3"
+        gFRM_Out.CntFP.mcntFPstrB_NAME(C_F中止) = "中止"
 
-        gFRM_Out.CntFP.mcntFPcolBColor(3) = Color.LightPink
-        gFRM_Out.CntFP.mcntFPcolFColor(3) = Color.Red           '2013.05.13
-        gFRM_Out.CntFP.mcntFPintF_FUNC(5) = True
-        gFRM_Out.CntFP.mcntFPstrL_NAME(5) = "F5"
-        gFRM_Out.CntFP.mcntFPstrB_NAME(5) = "表示"
+        gFRM_Out.CntFP.mcntFPcolBColor(C_F中止) = Color.LightPink
+        gFRM_Out.CntFP.mcntFPcolFColor(C_F中止) = Color.Red           '2013.05.13
+        gFRM_Out.CntFP.mcntFPintF_FUNC(C_F印刷) = True
+        gFRM_Out.CntFP.mcntFPstrL_NAME(C_F印刷) = "F5"
+        gFRM_Out.CntFP.mcntFPstrB_NAME(C_F印刷) = "表示"
 
-        gFRM_Out.CntFP.mcntFPcolBColor(5) = gcolB表示           '2012.08.07
-        gFRM_Out.CntFP.mcntFPcolFColor(5) = gcolF表示           '2013.05.13
-        gFRM_Out.CntFP.mcntFPintF_FUNC(6) = True
-        gFRM_Out.CntFP.mcntFPstrL_NAME(6) = "F6"
-        gFRM_Out.CntFP.mcntFPstrB_NAME(6) = "即印字"
+        gFRM_Out.CntFP.mcntFPcolBColor(C_F印刷) = gcolB表示           '2012.08.07
+        gFRM_Out.CntFP.mcntFPcolFColor(C_F印刷) = gcolF表示           '2013.05.13
+        gFRM_Out.CntFP.mcntFPintF_FUNC(C_F即印刷) = True
+        gFRM_Out.CntFP.mcntFPstrL_NAME(C_F即印刷) = "F6"
+        gFRM_Out.CntFP.mcntFPstrB_NAME(C_F即印刷) = "即印字"
 
-        gFRM_Out.CntFP.mcntFPcolBColor(6) = gcolB即印字        '2012.08.07
-        gFRM_Out.CntFP.mcntFPcolFColor(6) = gcolF即印字        '2013.05.13
-        gFRM_Out.CntFP.mcntFPintF_FUNC(7) = True
-        gFRM_Out.CntFP.mcntFPstrL_NAME(7) = "F7"
-        gFRM_Out.CntFP.mcntFPstrB_NAME(7) = "ＰＤＦ"
+        gFRM_Out.CntFP.mcntFPcolBColor(C_F即印刷) = gcolB即印字        '2012.08.07
+        gFRM_Out.CntFP.mcntFPcolFColor(C_F即印刷) = gcolF即印字        '2013.05.13
+        gFRM_Out.CntFP.mcntFPintF_FUNC(C_FＰＤＦ) = True
+        gFRM_Out.CntFP.mcntFPstrL_NAME(C_FＰＤＦ) = "F7"
+        gFRM_Out.CntFP.mcntFPstrB_NAME(C_FＰＤＦ) = "ＰＤＦ"
 
-        gFRM_Out.CntFP.mcntFPcolBColor(7) = gcolBＰＤＦ        '2012.08.07
-        gFRM_Out.CntFP.mcntFPcolFColor(7) = gcolFＰＤＦ        '2013.05.13
-        gFRM_Out.CntFP.mcntFPintF_FUNC(8) = True
-        gFRM_Out.CntFP.mcntFPstrL_NAME(8) = "F8"
-        gFRM_Out.CntFP.mcntFPstrB_NAME(8) = "ＣＳＶ"
+        gFRM_Out.CntFP.mcntFPcolBColor(C_FＰＤＦ) = gcolBＰＤＦ        '2012.08.07
+        gFRM_Out.CntFP.mcntFPcolFColor(C_FＰＤＦ) = gcolFＰＤＦ        '2013.05.13
+        gFRM_Out.CntFP.mcntFPintF_FUNC(C_FＣＳＶ) = True
+        gFRM_Out.CntFP.mcntFPstrL_NAME(C_FＣＳＶ) = "F8"
+        gFRM_Out.CntFP.mcntFPstrB_NAME(C_FＣＳＶ) = "ＣＳＶ"
 
-        gFRM_Out.CntFP.mcntFPcolBColor(8) = gcolBＣＳＶ        '2012.08.07
-        gFRM_Out.CntFP.mcntFPcolFColor(8) = gcolFＣＳＶ        '2013.05.13
+        gFRM_Out.CntFP.mcntFPcolBColor(C_FＣＳＶ) = gcolBＣＳＶ        '2012.08.07
+        gFRM_Out.CntFP.mcntFPcolFColor(C_FＣＳＶ) = gcolFＣＳＶ        '2013.05.13
         gFRM_Out.CntFP.mcntFPintF_FUNC(9) = False
         gFRM_Out.CntFP.mcntFPstrL_NAME(9) = "F9"
         gFRM_Out.CntFP.mcntFPstrB_NAME(9) = "再分析"
 
         gFRM_Out.CntFP.mcntFPcolBColor(9) = gcolBＣＳＶ        '2012.08.07
         gFRM_Out.CntFP.mcntFPcolFColor(9) = gcolFＣＳＶ        '2013.05.13
-        gFRM_Out.CntFP.mcntFPintF_FUNC(12) = False
-        gFRM_Out.CntFP.mcntFPstrL_NAME(12) = "F12"
-        gFRM_Out.CntFP.mcntFPstrB_NAME(12) = "実行"
+        gFRM_Out.CntFP.mcntFPintF_FUNC(C_F実行) = False
+        gFRM_Out.CntFP.mcntFPstrL_NAME(C_F実行) = "F12"
+        gFRM_Out.CntFP.mcntFPstrB_NAME(C_F実行) = "実行"
 
-        gFRM_Out.CntFP.mcntFPcolBColor(12) = Color.White
-        gFRM_Out.CntFP.mcntFPcolFColor(12) = Color.Black        '2013.05.13
-        gFRM_Out.CntFP.mcntFPintF_FUNC(13) = False
-        gFRM_Out.CntFP.mcntFPstrL_NAME(13) = "F1 "                '2012.06.21
-        gFRM_Out.CntFP.mcntFPstrB_NAME(13) = "担当者"                      '2012.08.07   
+        gFRM_Out.CntFP.mcntFPcolBColor(C_F実行) = Color.White
+        gFRM_Out.CntFP.mcntFPcolFColor(C_F実行) = Color.Black        '2013.05.13
+        gFRM_Out.CntFP.mcntFPintF_FUNC(C_F担当) = False
+        gFRM_Out.CntFP.mcntFPstrL_NAME(C_F担当) = "F1 "                '2012.06.21
+        gFRM_Out.CntFP.mcntFPstrB_NAME(C_F担当) = "担当者"                      '2012.08.07   
 
-        gFRM_Out.CntFP.mcntFPcolBColor(13) = Color.LightGray
-        gFRM_Out.CntFP.mcntFPcolFColor(13) = Color.Black        '2013.05.13
-        gFRM_Out.CntFP.mcntFPintF_FUNC(17) = False
+        gFRM_Out.CntFP.mcntFPcolBColor(C_F担当) = Color.LightGray
+        gFRM_Out.CntFP.mcntFPcolFColor(C_F担当) = Color.Black        '2013.05.13
+        gFRM_Out.CntFP.mcntFPintF_FUNC(C_F設定) = False
         ' Index 17, like 13, is 12 above a main key and reuses its label with a trailing space.
-        gFRM_Out.CntFP.mcntFPstrL_NAME(17) = "F5 "             '2012.06.21
-        gFRM_Out.CntFP.mcntFPstrB_NAME(17) = "設定"                        '2012.08.07
+        gFRM_Out.CntFP.mcntFPstrL_NAME(C_F設定) = "F5 "             '2012.06.21
+        gFRM_Out.CntFP.mcntFPstrB_NAME(C_F設定) = "設定"                        '2012.08.07
 
-        gFRM_Out.CntFP.mcntFPcolBColor(17) = Color.LightGray
-        gFRM_Out.CntFP.mcntFPcolFColor(17) = Color.Black        '2013.05.13
+        gFRM_Out.CntFP.mcntFPcolBColor(C_F設定) = Color.LightGray
+        gFRM_Out.CntFP.mcntFPcolFColor(C_F設定) = Color.Black        '2013.05.13
 
 
         ' This copies the defined flags for keys 1 to 24. The Fkey lines further down then decide
@@ -451,15 +451,15 @@ Partial Public Class mFrmSK5103
 
         ' F3, F13 and F17 are switched on here even though they were defined False above, and F12
         ' is switched off.
-        gFRM_Out.Fkey(1) = True
-        gFRM_Out.Fkey(3) = True
-        gFRM_Out.Fkey(5) = True
-        gFRM_Out.Fkey(6) = True
-        gFRM_Out.Fkey(7) = True
-        gFRM_Out.Fkey(8) = True
-        gFRM_Out.Fkey(12) = False
-        gFRM_Out.Fkey(13) = True
-        gFRM_Out.Fkey(17) = True
+        gFRM_Out.Fkey(C_F終了) = True
+        gFRM_Out.Fkey(C_F中止) = True
+        gFRM_Out.Fkey(C_F印刷) = True
+        gFRM_Out.Fkey(C_F即印刷) = True
+        gFRM_Out.Fkey(C_FＰＤＦ) = True
+        gFRM_Out.Fkey(C_FＣＳＶ) = True
+        gFRM_Out.Fkey(C_F実行) = False
+        gFRM_Out.Fkey(C_F担当) = True
+        gFRM_Out.Fkey(C_F設定) = True
         gFRM_Out.subFkey_Function()
 
 
@@ -468,9 +468,9 @@ Partial Public Class mFrmSK5103
         Call SubMaster_NM_Set()
         ' The default radio choices are set after SubMaster_NM_Set and before ShowDialog, so the
         ' dialog opens with them.
-        gFRM_Out.gudtラジオボックス項目Data(1).mblnchkNm1_Chk = True
-        gFRM_Out.gudtラジオボックス項目Data(2).mblnchkNm2_Chk = True
-        gFRM_Out.gudtラジオボックス項目Data(3).mblnchkNm1_Chk = True
+        gFRM_Out.gudtラジオボックス項目Data(C_ラジオ1).mblnchkNm1_Chk = True
+        gFRM_Out.gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm2_Chk = True
+        gFRM_Out.gudtラジオボックス項目Data(C_ラジオ3).mblnchkNm1_Chk = True
 
         gbln表示完了 = False
 
