@@ -72,29 +72,9 @@ Public Class RptSK5103_Out
         Dim Title As String
 
         Dim Brand As String
-        Dim mstrbrand As String
-        Dim mystrbrand As String
-        Dim mintS As Integer
 
         Title = Replace(gFrmプリント範囲.gudt項目Data(C_部門).mstrName, "*", "")
         Brand = Replace(gFrmプリント範囲.gudt項目Data(C_メーカー).mstrName, "*", "")
-        mystrbrand = ""
-        mstrbrand = ""
-        mintS = 2
-        Select Case gintRbn2_Type
-            Case 1
-                mstrbrand = Replace(Replace(gudtラジオボックス項目Data(mintS).mstrchkNm1, " ", ""), "　", "").Trim
-            Case 2
-                mstrbrand = Replace(Replace(gudtラジオボックス項目Data(mintS).mstrchkNm2, " ", ""), "　", "").Trim
-            Case 3
-                mstrbrand = Replace(Replace(gudtラジオボックス項目Data(mintS).mstrchkNm3, " ", ""), "　", "").Trim
-            Case 4
-                mstrbrand = Replace(Replace(gudtラジオボックス項目Data(mintS).mstrchkNm4, " ", ""), "　", "").Trim
-            Case 5
-                mstrbrand = Replace(Replace(gudtラジオボックス項目Data(mintS).mstrchkNm5, " ", ""), "　", "").Trim
-            Case 6
-                mstrbrand = Replace(Replace(gudtラジオボックス項目Data(mintS).mstrchkNm6, " ", ""), "　", "").Trim
-        End Select
         '部門マスター選択時と仕入先マスター選択時
 
         If gintRbn3_Type = 1 Then
@@ -102,11 +82,9 @@ Public Class RptSK5103_Out
             ' detail column; any other type swaps them. Both names have "*" removed.
             lblHBUMON.Text = Title
             lblブランド.Text = Brand
-            mystrbrand = Replace(Title, ":", "").Trim
         Else
             lblHBUMON.Text = Brand
             lblブランド.Text = Title
-            mystrbrand = Replace(Brand, ":", "").Trim
         End If
         ' When gintIniTotalPage is 1, the page number and its separator are hidden and lblPage
         ' moves to 9.66 layout units. Only txtTotalPage stays, with its summary running over the
@@ -379,9 +357,6 @@ Public Class RptSK5103_Out
         Dim mystrPath As String
         Dim mystrPNGPath As String
         Dim mystrBMPPath As String
-        Dim fstr As IO.FileStream
-        Dim fstr2 As IO.FileStream
-        Dim fstr3 As IO.FileStream
 
         ' A "/" in the number would be read as a path separator, so it is replaced to keep the
         ' number a single file name.
@@ -402,17 +377,14 @@ Public Class RptSK5103_Out
         If IO.File.Exists(mystrPNGPath) = True Then
             ' Image.FromStream requires its stream to stay open for as long as the image is used.
             ' Disposing the stream here would make the picture fail when it is drawn.
-            fstr = New IO.FileStream(mystrPNGPath, IO.FileMode.Open, IO.FileAccess.Read)
-            Me.Image.Image = System.Drawing.Image.FromStream(fstr)
-            mfstrImage = fstr
+            mfstrImage = New IO.FileStream(mystrPNGPath, IO.FileMode.Open, IO.FileAccess.Read)
+            Me.Image.Image = System.Drawing.Image.FromStream(mfstrImage)
         ElseIf IO.File.Exists(mystrBMPPath) = True Then
-            fstr2 = New IO.FileStream(mystrBMPPath, IO.FileMode.Open, IO.FileAccess.Read)
-            Me.Image.Image = System.Drawing.Image.FromStream(fstr2)
-            mfstrImage = fstr2
+            mfstrImage = New IO.FileStream(mystrBMPPath, IO.FileMode.Open, IO.FileAccess.Read)
+            Me.Image.Image = System.Drawing.Image.FromStream(mfstrImage)
         ElseIf IO.File.Exists(mystrPath) = True Then
-            fstr3 = New IO.FileStream(mystrPath, IO.FileMode.Open, IO.FileAccess.Read)
-            Me.Image.Image = System.Drawing.Image.FromStream(fstr3)
-            mfstrImage = fstr3
+            mfstrImage = New IO.FileStream(mystrPath, IO.FileMode.Open, IO.FileAccess.Read)
+            Me.Image.Image = System.Drawing.Image.FromStream(mfstrImage)
         Else
             Me.Image.Visible = False
         End If

@@ -693,7 +693,6 @@ Fncデータ取得実行_Sort:
     End Function
     '棚卸日の設定を行う
     Private Function FncTANAKAN_New_Set() As Boolean
-        Dim blnRET As Boolean = True
         Dim objclsTanakanSub As New clsTANAKAN_SUB.mclsTANAKAN_SUB
 
         With objclsTanakanSub
@@ -702,10 +701,8 @@ Fncデータ取得実行_Sort:
             .mintTNMTNO = gintIni端末
             ' The result of the stocktaking step decides whether the rest of the data retrieval
             ' goes on.
-            blnRET = .fncTANAKAN_SK5997_SET(gdtbSub)
+            Return .fncTANAKAN_SK5997_SET(gdtbSub)
         End With
-
-        Return blnRET
     End Function
 
 End Class

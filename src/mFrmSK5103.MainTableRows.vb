@@ -250,7 +250,6 @@ Partial Public Class mFrmSK5103
     ''' then returns the result of FncTANAKAN_New_Set.
     ''' </summary>
     Private Function FncTANAKAN_Zaiko_Siire_Set() As Boolean
-        Dim RET As Boolean
         Dim dRow As DataRow
         Dim i As Integer
         Dim intTENPO As Integer
@@ -261,7 +260,6 @@ Partial Public Class mFrmSK5103
         Dim intSet As Integer
         Dim intSUB As Integer
         Dim PA() As Object
-        RET = True
 
         intSet = gFrmプリント範囲.gFrm店舗選択.mintTenpo_Max
         ReDim PA(2)
@@ -309,8 +307,7 @@ Partial Public Class mFrmSK5103
                 End With
             Next
         End With
-        RET = FncTANAKAN_New_Set()
-        Return RET
+        Return FncTANAKAN_New_Set()
     End Function
 
     ''' <summary>
@@ -320,8 +317,6 @@ Partial Public Class mFrmSK5103
     Private Function FncHINBAN_KIKAKCD1_Get(ByVal intMAKER As Integer, ByVal strHINBAN As String) As Integer
         Dim dr As DataRow
         Dim PA(1) As Object
-        Dim RET As Integer
-        RET = 0
 
         PA(0) = intMAKER
         PA(1) = strHINBAN
@@ -340,9 +335,7 @@ Partial Public Class mFrmSK5103
 
         ' A cached row is returned as stored, even when that product's master changes later in the
         ' run.
-        RET = dr.Item("KIKAKCD1")
-
-        Return RET
+        Return dr.Item("KIKAKCD1")
     End Function
 #End Region
 
@@ -352,10 +345,8 @@ Partial Public Class mFrmSK5103
     ''' always returns True.
     ''' </summary>
     Private Function FncHinbanSyohn_To_dtbSUB() As Boolean
-        Dim RET As Boolean
         Dim intI As Integer
         Dim intROW As Integer
-        RET = True
 
         gdtbSub.Clear()
 
@@ -366,7 +357,7 @@ Partial Public Class mFrmSK5103
                 subRowData_HinabnSyohn_Syori(.gudtOutTable_1.Rows(intI))
             Next
         End With
-        Return RET
+        Return True
     End Function
     Private Sub subRowData_HinabnSyohn_Syori(ByVal Row As DataRow)
         Dim drSUB As DataRow

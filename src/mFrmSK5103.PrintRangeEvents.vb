@@ -15,41 +15,37 @@ Partial Public Class mFrmSK5103
     ''' </summary>
     Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
 
-        Dim iintI As Integer
-
-        iintI = intI
-
-        gudt項目Data(iintI).mstrName = strData(1)
-        gudt項目Data(iintI).mintFlag = strData(2)
-        gudt項目Data(iintI).mintKey = strData(3)
-        gudt項目Data(iintI).mintPosX = strData(4)
-        gudt項目Data(iintI).mintPosY = strData(5)
-        gudt項目Data(iintI).mintIndex = strData(6)
-        gudt項目Data(iintI).mintTabStop = strData(7)
-        gudt項目Data(iintI).mintHome = strData(8)
-        gudt項目Data(iintI).mintOrder = strData(9)
-        gudt項目Data(iintI).mintNoteFlag = strData(10)
-        gudt項目Data(iintI).mstrNoteContents = strData(11)
+        gudt項目Data(intI).mstrName = strData(1)
+        gudt項目Data(intI).mintFlag = strData(2)
+        gudt項目Data(intI).mintKey = strData(3)
+        gudt項目Data(intI).mintPosX = strData(4)
+        gudt項目Data(intI).mintPosY = strData(5)
+        gudt項目Data(intI).mintIndex = strData(6)
+        gudt項目Data(intI).mintTabStop = strData(7)
+        gudt項目Data(intI).mintHome = strData(8)
+        gudt項目Data(intI).mintOrder = strData(9)
+        gudt項目Data(intI).mintNoteFlag = strData(10)
+        gudt項目Data(intI).mstrNoteContents = strData(11)
         ' The text-output flag is taken from column 12 only for printable items. Otherwise it is
         ' forced to 0 whatever the file says.
-        If gudt項目Data(iintI).mintFlag = 1 Then    '項目印字できる時
-            gudt項目Data(iintI).mintToTxtFlag = strData(12)
+        If gudt項目Data(intI).mintFlag = 1 Then    '項目印字できる時
+            gudt項目Data(intI).mintToTxtFlag = strData(12)
         Else
-            gudt項目Data(iintI).mintToTxtFlag = 0
+            gudt項目Data(intI).mintToTxtFlag = 0
         End If
         ' Item 16 keeps its range as strings, and only its To value is trimmed. Every other item
         ' converts columns 13 and 14 to numbers.
         If intI = C_品番 Then
-            gudt項目Data(iintI).mstrInitFrom = strData(13)
-            gudt項目Data(iintI).mstrInitTo = strData(14).Trim
+            gudt項目Data(intI).mstrInitFrom = strData(13)
+            gudt項目Data(intI).mstrInitTo = strData(14).Trim
         Else
-            gudt項目Data(iintI).mlngInitFrom = strData(13)
-            gudt項目Data(iintI).mlngInitTo = strData(14)
+            gudt項目Data(intI).mlngInitFrom = strData(13)
+            gudt項目Data(intI).mlngInitTo = strData(14)
         End If
-        gudt項目Data(iintI).mintNnsMaxByte = strData(15)
-        gudt項目Data(iintI).mintCopyFlag = strData(16)
-        gudt項目Data(iintI).mstrMemo1 = strData(17)
-        gudt項目Data(iintI).mstrMemo2 = strData(18)
+        gudt項目Data(intI).mintNnsMaxByte = strData(15)
+        gudt項目Data(intI).mintCopyFlag = strData(16)
+        gudt項目Data(intI).mstrMemo1 = strData(17)
+        gudt項目Data(intI).mstrMemo2 = strData(18)
 
     End Sub
 
@@ -83,40 +79,36 @@ Partial Public Class mFrmSK5103
     ''' </summary>
     Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
 
-        Dim iintI As Integer
-
-        iintI = intI
-
-        gudt帳票ヘッダー項目Data(iintI).mstrHeaderNm1 = strData(1)
-        gudt帳票ヘッダー項目Data(iintI).mstrHeaderNm2 = strData(2)
-        gudt帳票ヘッダー項目Data(iintI).mstrHeaderNm3 = strData(3)
-        gudt帳票ヘッダー項目Data(iintI).mstrHeaderNm4 = strData(4)
-        gudt帳票ヘッダー項目Data(iintI).mstrHeaderNm5 = strData(5)
-        gudt帳票ヘッダー項目Data(iintI).mstrHeaderNm6 = strData(6)
-        gudt帳票ヘッダー項目Data(iintI).mstrHeaderNm7 = strData(7)
-        gudt帳票ヘッダー項目Data(iintI).mstrHeaderNm8 = strData(8)
-        gudt帳票ヘッダー項目Data(iintI).mstrHeaderNm9 = strData(9)
-        gudt帳票ヘッダー項目Data(iintI).mstrHeaderNm10 = strData(10)
-        gudt帳票ヘッダー項目Data(iintI).mstrHeaderNm11 = strData(11)
-        gudt帳票ヘッダー項目Data(iintI).mstrHeaderNm12 = strData(12)
-        gudt帳票ヘッダー項目Data(iintI).mstrHeaderNm13 = strData(13)
-        gudt帳票ヘッダー項目Data(iintI).mstrHeaderNm14 = strData(14)
-        gudt帳票ヘッダー項目Data(iintI).mstrHeaderNm15 = strData(15)
-        gudt帳票ヘッダー項目Data(iintI).mstrHeaderNm16 = strData(16)
-        gudt帳票ヘッダー項目Data(iintI).mstrHeaderNm17 = strData(17)
-        gudt帳票ヘッダー項目Data(iintI).mstrHeaderNm18 = strData(18)
-        gudt帳票ヘッダー項目Data(iintI).mstrHeaderNm19 = strData(19)
-        gudt帳票ヘッダー項目Data(iintI).mstrHeaderNm20 = strData(20)
-        gudt帳票ヘッダー項目Data(iintI).mstrHeaderNm21 = strData(21)
-        gudt帳票ヘッダー項目Data(iintI).mstrHeaderNm22 = strData(22)
-        gudt帳票ヘッダー項目Data(iintI).mstrHeaderNm23 = strData(23)
-        gudt帳票ヘッダー項目Data(iintI).mstrHeaderNm24 = strData(24)
-        gudt帳票ヘッダー項目Data(iintI).mstrHeaderNm25 = strData(25)
-        gudt帳票ヘッダー項目Data(iintI).mstrHeaderNm26 = strData(26)
-        gudt帳票ヘッダー項目Data(iintI).mstrHeaderNm27 = strData(27)
-        gudt帳票ヘッダー項目Data(iintI).mstrHeaderNm28 = strData(28)
-        gudt帳票ヘッダー項目Data(iintI).mstrHeaderNm29 = strData(29)
-        gudt帳票ヘッダー項目Data(iintI).mstrHeaderNm30 = strData(30)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm1 = strData(1)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm2 = strData(2)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm3 = strData(3)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm4 = strData(4)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm5 = strData(5)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm6 = strData(6)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm7 = strData(7)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm8 = strData(8)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm9 = strData(9)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm10 = strData(10)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm11 = strData(11)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm12 = strData(12)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm13 = strData(13)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm14 = strData(14)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm15 = strData(15)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm16 = strData(16)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm17 = strData(17)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm18 = strData(18)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm19 = strData(19)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm20 = strData(20)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm21 = strData(21)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm22 = strData(22)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm23 = strData(23)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm24 = strData(24)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm25 = strData(25)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm26 = strData(26)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm27 = strData(27)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm28 = strData(28)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm29 = strData(29)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm30 = strData(30)
 
     End Sub
 
@@ -133,9 +125,6 @@ Partial Public Class mFrmSK5103
         Call subGetkikakNM()        '文字コード追加のため 20120731
     End Sub
     Private Sub subGetBumonNM()
-        Dim strSQL As String = ""
-        Dim clsComG As cls共通処理.cls共通処理
-
         Dim objDataColumn(0) As DataColumn
         ' The primary key on CD means two rows with the same code cannot coexist, and rows can be
         ' looked up with Rows.Find by code.
@@ -149,9 +138,6 @@ Partial Public Class mFrmSK5103
         End With
     End Sub
     Private Sub subGetMakerNM()
-        Dim strSQL As String = ""
-        Dim clsComG As cls共通処理.cls共通処理
-
         Dim objDataColumn(0) As DataColumn
         objDataColumn(0) = gdtbMaker.Columns.Add("CD", Type.GetType("System.Int32"))
         gdtbMaker.PrimaryKey = objDataColumn
@@ -163,9 +149,6 @@ Partial Public Class mFrmSK5103
         End With
     End Sub
     Private Sub subGetColorNM()
-        Dim strSQL As String = ""
-        Dim clsComG As cls共通処理.cls共通処理
-
         Dim objDataColumn(0) As DataColumn
         objDataColumn(0) = gdtbcolor.Columns.Add("CD", Type.GetType("System.Int32"))
         gdtbcolor.PrimaryKey = objDataColumn
@@ -180,9 +163,6 @@ Partial Public Class mFrmSK5103
         End With
     End Sub
     Private Sub subGetsizeNM()
-        Dim strSQL As String = ""
-        Dim clsComG As cls共通処理.cls共通処理
-
         Dim objDataColumn(0) As DataColumn
         objDataColumn(0) = gdtbsize.Columns.Add("CD", Type.GetType("System.Int32"))
         gdtbsize.PrimaryKey = objDataColumn
@@ -195,9 +175,6 @@ Partial Public Class mFrmSK5103
         End With
     End Sub
     Private Sub subGetkikakNM()
-        Dim strSQL As String = ""
-        Dim clsComG As cls共通処理.cls共通処理
-
         ' The key spans department, spec code and KIKAKMEIS, so a spec code only needs to be
         ' unique within that combination.
         Dim objDataColumn(2) As DataColumn
@@ -220,11 +197,6 @@ Partial Public Class mFrmSK5103
     '#######################
     Public Sub gFrmプリント範囲_TxtIn(ByVal e As Integer)
 
-        Dim intCntFKey As Integer
-        Dim intCntTxtNum As Integer
-        Dim intTxtNum As Integer
-
-        intCntFKey = e
     End Sub
 
 #End Region
@@ -308,11 +280,7 @@ Partial Public Class mFrmSK5103
     '　作成：
     '---------------------------------------------------------------------------
     Public Sub gFrmプリント範囲_TxtChg(ByVal e As Integer)
-        With gFrmプリント範囲
-            Dim intCntTxtNum As Integer
 
-            intCntTxtNum = e
-        End With
     End Sub
 
     '------------------------------------------------------------------------------------------------------
@@ -323,16 +291,12 @@ Partial Public Class mFrmSK5103
     '  作成：
     '------------------------------------------------------------------------------------------------------
     Public Sub gFrmプリント範囲_Lost(ByVal e As Integer)
-        Dim intCntTxtNum As Integer
 
         ' Lost events can arrive when no form instance exists. The check prevents a null reference
         ' below.
         If gFrmプリント範囲 Is Nothing Then Exit Sub
 
         With gFrmプリント範囲
-            If .mblnChk_Cancel = False Then
-                intCntTxtNum = e
-            End If
             ' The cancel flag is cleared after every Lost event, so one cancel suppresses only a
             ' single check.
             .mblnChk_Cancel = False
@@ -714,17 +678,9 @@ FncStdUriage_Get_EXIT:
         '------------------------------------------------------------------------------------------------------
 
         Dim strTitle_Write_Data As String
-        Dim intI, intYoso, intFlgNO As Integer
-        Dim dtmWk As Date
-        Dim strKassan(7) As String
+        Dim intI, intFlgNO As Integer
 
         strTitle_Write_Data = ""
-
-        If gintRbn3_Type = 1 Then
-            intYoso = 2
-        Else
-            intYoso = 3
-        End If
 
         ' All column names come from header definition row 2.
         intFlgNO = C_ヘッダー2

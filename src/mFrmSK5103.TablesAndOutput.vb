@@ -13,7 +13,6 @@ Partial Public Class mFrmSK5103
     ' メイン処理
     '==========================================================================================
     Private Sub subMainDataTable_Set()
-        Dim pfcolwork As DataColumn             '条件変換用
         ' The array is declared with upper bound 1, so it holds two columns. Both slots must be
         ' filled before it is set as PrimaryKey.
         Dim pfcolmain(1) As DataColumn      'プライマリーキー定義用
@@ -281,7 +280,7 @@ Partial Public Class mFrmSK5103
         ModSK5103_Main.gdtbMAINSub.PrimaryKey = colThese
 
         'レコード登録
-        pfcolwork = ModSK5103_Main.gdtbMAINSub.Columns.Add("COUNT", GetType(Int32))
+        ModSK5103_Main.gdtbMAINSub.Columns.Add("COUNT", GetType(Int32))
         ModSK5103_Main.gdtbMAINSub.Columns("COUNT").DefaultValue = 0
 
     End Sub
@@ -290,7 +289,6 @@ Partial Public Class mFrmSK5103
     ' SUB処理
     '==========================================================================================
     Private Sub subSubDataTable_Set()
-        Dim pfcolwork As DataColumn             '条件変換用
         Dim pfcolmain(2) As DataColumn      'プライマリーキー定義用
         'クリア
         ModSK5103_Main.gdtbSub.Clear()
@@ -310,10 +308,10 @@ Partial Public Class mFrmSK5103
         ModSK5103_Main.gdtbSub.PrimaryKey = pfcolmain
 
         'レコード登録
-        pfcolwork = ModSK5103_Main.gdtbSub.Columns.Add("SUB", Type.GetType("System.Int32"))
+        ModSK5103_Main.gdtbSub.Columns.Add("SUB", Type.GetType("System.Int32"))
         ModSK5103_Main.gdtbSub.Columns("SUB").DefaultValue = 0
 
-        pfcolwork = ModSK5103_Main.gdtbSub.Columns.Add("SSDATE", Type.GetType("System.Int32"))
+        ModSK5103_Main.gdtbSub.Columns.Add("SSDATE", Type.GetType("System.Int32"))
         ModSK5103_Main.gdtbSub.Columns("SSDATE").DefaultValue = 0
     End Sub
 
@@ -321,7 +319,6 @@ Partial Public Class mFrmSK5103
     ' 商品番号別DataTable作成（共通）
     '==========================================================================================
     Private Sub subHinbanDataTable_Set()
-        Dim pfcolwork As DataColumn             '条件変換用
         Dim pfcolmain(1) As DataColumn      'プライマリーキー定義用
 
         'クリア
@@ -337,29 +334,29 @@ Partial Public Class mFrmSK5103
         ModSK5103_Main.gdtbHinban.PrimaryKey = pfcolmain
 
         'レコード登録
-        pfcolwork = ModSK5103_Main.gdtbHinban.Columns.Add("URKEI", Type.GetType("System.Decimal"))
+        ModSK5103_Main.gdtbHinban.Columns.Add("URKEI", Type.GetType("System.Decimal"))
         ' URKEI, KOSU and DKEI use the same names and Decimal type as in gdtbMain, and MAKER and
         ' the BUMON columns match it as Int32.
         ModSK5103_Main.gdtbHinban.Columns("URKEI").DefaultValue = 0
-        pfcolwork = ModSK5103_Main.gdtbHinban.Columns.Add("KOSU", Type.GetType("System.Decimal"))
+        ModSK5103_Main.gdtbHinban.Columns.Add("KOSU", Type.GetType("System.Decimal"))
         ModSK5103_Main.gdtbHinban.Columns("KOSU").DefaultValue = 0
-        pfcolwork = ModSK5103_Main.gdtbHinban.Columns.Add("DKEI", Type.GetType("System.Decimal"))
+        ModSK5103_Main.gdtbHinban.Columns.Add("DKEI", Type.GetType("System.Decimal"))
         ModSK5103_Main.gdtbHinban.Columns("DKEI").DefaultValue = 0
 
         ' LANK exists only in this table and not in gdtbMain.
-        pfcolwork = ModSK5103_Main.gdtbHinban.Columns.Add("LANK", Type.GetType("System.Int32"))
+        ModSK5103_Main.gdtbHinban.Columns.Add("LANK", Type.GetType("System.Int32"))
         ModSK5103_Main.gdtbHinban.Columns("LANK").DefaultValue = 0
 
-        pfcolwork = ModSK5103_Main.gdtbHinban.Columns.Add("MAKER", Type.GetType("System.Int32"))
+        ModSK5103_Main.gdtbHinban.Columns.Add("MAKER", Type.GetType("System.Int32"))
         ModSK5103_Main.gdtbHinban.Columns("MAKER").DefaultValue = 0
 
-        pfcolwork = ModSK5103_Main.gdtbHinban.Columns.Add("BUMON", Type.GetType("System.Int32"))
+        ModSK5103_Main.gdtbHinban.Columns.Add("BUMON", Type.GetType("System.Int32"))
         ModSK5103_Main.gdtbHinban.Columns("BUMON").DefaultValue = 0
 
-        pfcolwork = ModSK5103_Main.gdtbHinban.Columns.Add("BUMON_M", Type.GetType("System.Int32"))
+        ModSK5103_Main.gdtbHinban.Columns.Add("BUMON_M", Type.GetType("System.Int32"))
         ModSK5103_Main.gdtbHinban.Columns("BUMON_M").DefaultValue = 0
 
-        pfcolwork = ModSK5103_Main.gdtbHinban.Columns.Add("BUMON_S", Type.GetType("System.Int32"))
+        ModSK5103_Main.gdtbHinban.Columns.Add("BUMON_S", Type.GetType("System.Int32"))
         ModSK5103_Main.gdtbHinban.Columns("BUMON_S").DefaultValue = 0
 
     End Sub
@@ -368,7 +365,6 @@ Partial Public Class mFrmSK5103
     ' 商品番号ごとDataTable作成（メーカ商品用）
     '==========================================================================================
     Private Sub subHinban_MFDataTable_Set()
-        Dim pfcolwork As DataColumn             '条件変換用
         Dim pfcolmain(1) As DataColumn      'プライマリーキー定義用
 
         'クリア
@@ -386,7 +382,7 @@ Partial Public Class mFrmSK5103
         ModSK5103_Main.gdtbHinban_MF.PrimaryKey = pfcolmain
 
         'レコード登録
-        pfcolwork = ModSK5103_Main.gdtbHinban_MF.Columns.Add("KIKAKCD1", Type.GetType("System.Int32"))
+        ModSK5103_Main.gdtbHinban_MF.Columns.Add("KIKAKCD1", Type.GetType("System.Int32"))
         ModSK5103_Main.gdtbHinban_MF.Columns("KIKAKCD1").DefaultValue = 0
 
     End Sub

@@ -1,5 +1,5 @@
 ' Stand-ins for the master classes of the retail system (clsTENPO, clsBUMON, clsSYSTM,
-' clsTANTO, clsMAKER, clsSNAME, clsHINBAN, clsKIKAK, frmMASTER_GET, cls共通処理): each reads
+' clsTANTO, clsMAKER, clsSNAME, clsHINBAN, clsKIKAK, frmMASTER_GET): each reads
 ' its table of the stand-in database (StandIn.MateDB).
 Option Strict On
 
@@ -22,11 +22,6 @@ End Namespace
 Namespace frmMASTER_GET
     Public Class mfrmMASTER_GET
         Public mcnnMate As OracleConnection
-    End Class
-End Namespace
-
-Namespace cls共通処理
-    Public Class cls共通処理
     End Class
 End Namespace
 
