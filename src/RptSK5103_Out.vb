@@ -31,7 +31,7 @@ Public Class RptSK5103_Out
     ''' before the report is created. Rows added later are never printed. With zero rows, the first
     ''' FetchData call ends the report with no detail.
     ''' </summary>
-    Private mintDitailMax As Integer = gdtbMain.Rows.Count
+    Private mintDetailMax As Integer = gdtbMain.Rows.Count
     Private mintMaxPage As Integer
     Private mintPage As Integer
     Private mbln1LinePrint As Boolean
@@ -130,39 +130,39 @@ Public Class RptSK5103_Out
         Fields("SEQ").Value = Format(gobjCommDB.mintPrintSEQ_999, "#######0")
         Fields("HDATE").Value = Format(Now, "印字日時 : yyyy年MM月dd日 HH:mm:ss")
         ' Sets the progress bar maximum; FetchData advances index 1 once per row.
-        gcntFP.mcntFPintPbar(0) = mintDitailMax
+        gcntFP.mcntFPintPbar(0) = mintDetailMax
 
     End Sub
 
-    Private Sub RptSK5103_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
+    Private Sub RptSK5103_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
         ''eArgs.EOF
         ''trueになると抜ける
         ''無限ループのように動く
 
-        Dim mintSi As Integer = 0
+        Dim intSi As Integer = 0
 
         ' ActiveReports keeps raising FetchData until EOF is set. Each call prints row mintI and
-        ' then advances it by one, so rows 0 to mintDitailMax - 1 are each printed once, in table
+        ' then advances it by one, so rows 0 to mintDetailMax - 1 are each printed once, in table
         ' order.
-        If mintI > mintDitailMax - 1 Then
+        If mintI > mintDetailMax - 1 Then
             eArgs.EOF = True
             Exit Sub
         End If
 
         '初期編集
 
-        For mintSi = 1 To 10
+        For intSi = 1 To 10
             ' Only the first COUNT period slots are refilled below, so all ten slots are blanked
             ' first. Without this, a record with fewer slots would still show the previous
             ' record's numbers. The names are built as lblSKosu1 to lblSKosu10 but lblZAI01 to
             ' lblZAI10 (two digits for ZAI only), so renaming any of these controls in the layout
             ' breaks the lookup.
-            CType(Detail.Controls.Item("lblSKosu" & Format(mintSi, "0")), DataDynamics.ActiveReports.Label).Text = ""
-            CType(Detail.Controls.Item("lbl4Kosu" & Format(mintSi, "0")), DataDynamics.ActiveReports.Label).Text = ""
-            CType(Detail.Controls.Item("lbl3Kosu" & Format(mintSi, "0")), DataDynamics.ActiveReports.Label).Text = ""
-            CType(Detail.Controls.Item("lbl2Kosu" & Format(mintSi, "0")), DataDynamics.ActiveReports.Label).Text = ""
-            CType(Detail.Controls.Item("lbl1Kosu" & Format(mintSi, "0")), DataDynamics.ActiveReports.Label).Text = ""
-            CType(Detail.Controls.Item("lblZAI" & Format(mintSi, "00")), DataDynamics.ActiveReports.Label).Text = ""
+            CType(Detail.Controls.Item("lblSKosu" & Format(intSi, "0")), DataDynamics.ActiveReports.Label).Text = ""
+            CType(Detail.Controls.Item("lbl4Kosu" & Format(intSi, "0")), DataDynamics.ActiveReports.Label).Text = ""
+            CType(Detail.Controls.Item("lbl3Kosu" & Format(intSi, "0")), DataDynamics.ActiveReports.Label).Text = ""
+            CType(Detail.Controls.Item("lbl2Kosu" & Format(intSi, "0")), DataDynamics.ActiveReports.Label).Text = ""
+            CType(Detail.Controls.Item("lbl1Kosu" & Format(intSi, "0")), DataDynamics.ActiveReports.Label).Text = ""
+            CType(Detail.Controls.Item("lblZAI" & Format(intSi, "00")), DataDynamics.ActiveReports.Label).Text = ""
         Next
 
         'データのセット
@@ -226,9 +226,9 @@ Public Class RptSK5103_Out
             ' COUNT sets how many period slots carry data. Slot numbers past 10 have no labels and
             ' fall through the Select. A COUNT of 0 or less fills none, leaving the slots blank
             ' from the clearing above.
-            For mintSi = 1 To i行数
+            For intSi = 1 To i行数
 
-                Select Case mintSi
+                Select Case intSi
                     Case 1
                         ' Every slot column read here must be non-null, because CDec fails on
                         ' DBNull. "#0" prints a whole number with no separators and rounds any
@@ -354,19 +354,19 @@ Public Class RptSK5103_Out
     ''' </summary>
     Private Sub subImage_get(ByVal intMaker As Integer, ByVal strHinban As String)
 
-        Dim mystrPath As String
-        Dim mystrPNGPath As String
-        Dim mystrBMPPath As String
+        Dim strNoImagePath As String
+        Dim strJPGPath As String
+        Dim strBMPPath As String
 
         ' A "/" in the number would be read as a path separator, so it is replaced to keep the
         ' number a single file name.
         strHinban = Replace(strHinban, "/", "_")
 
         ' Lookup order is <maker>\<number>.jpg, then .bmp, then the shared NON_IMAGE.jpg. If none
-        ' exists, the picture is hidden. The variable named PNG holds the .jpg path.
-        mystrPNGPath = "Z:\MATE\IMAGE\" & Format(intMaker, "#0") & "\" & strHinban & ".jpg"
-        mystrBMPPath = "Z:\MATE\IMAGE\" & Format(intMaker, "#0") & "\" & strHinban & ".bmp"
-        mystrPath = "Z:\MATE\IMAGE\NON_IMAGE.jpg"
+        ' exists, the picture is hidden.
+        strJPGPath = "Z:\MATE\IMAGE\" & Format(intMaker, "#0") & "\" & strHinban & ".jpg"
+        strBMPPath = "Z:\MATE\IMAGE\" & Format(intMaker, "#0") & "\" & strHinban & ".bmp"
+        strNoImagePath = "Z:\MATE\IMAGE\NON_IMAGE.jpg"
 
         ' This is reset on every record because an earlier record with no image may have hidden
         ' the control.
@@ -374,16 +374,16 @@ Public Class RptSK5103_Out
 
         If mfstrImage IsNot Nothing Then mfstrImage.Close()
 
-        If IO.File.Exists(mystrPNGPath) = True Then
+        If IO.File.Exists(strJPGPath) = True Then
             ' Image.FromStream requires its stream to stay open for as long as the image is used.
             ' Disposing the stream here would make the picture fail when it is drawn.
-            mfstrImage = New IO.FileStream(mystrPNGPath, IO.FileMode.Open, IO.FileAccess.Read)
+            mfstrImage = New IO.FileStream(strJPGPath, IO.FileMode.Open, IO.FileAccess.Read)
             Me.Image.Image = System.Drawing.Image.FromStream(mfstrImage)
-        ElseIf IO.File.Exists(mystrBMPPath) = True Then
-            mfstrImage = New IO.FileStream(mystrBMPPath, IO.FileMode.Open, IO.FileAccess.Read)
+        ElseIf IO.File.Exists(strBMPPath) = True Then
+            mfstrImage = New IO.FileStream(strBMPPath, IO.FileMode.Open, IO.FileAccess.Read)
             Me.Image.Image = System.Drawing.Image.FromStream(mfstrImage)
-        ElseIf IO.File.Exists(mystrPath) = True Then
-            mfstrImage = New IO.FileStream(mystrPath, IO.FileMode.Open, IO.FileAccess.Read)
+        ElseIf IO.File.Exists(strNoImagePath) = True Then
+            mfstrImage = New IO.FileStream(strNoImagePath, IO.FileMode.Open, IO.FileAccess.Read)
             Me.Image.Image = System.Drawing.Image.FromStream(mfstrImage)
         Else
             Me.Image.Visible = False
@@ -889,12 +889,12 @@ Public Class RptSK5103_Out
     ''' </summary>
     Private Sub sub検索条件設定処理()
         Dim dtbtitle As New DataTable '検索条件テーブル
-        Dim dtbSORT As String
+        Dim strSORT As String
         Dim intj As Integer
 
-        dtbSORT = " POSY "
+        strSORT = " POSY "
 
-        Call subdtbTilet_New_Set(dtbtitle)
+        Call subdtbTitle_New_Set(dtbtitle)
 
         ' intj starts at -1 and is passed ByRef. After the fill, it holds the index of the last
         ' row added, which is the bound Sub検索条件設定 loops to.
@@ -907,7 +907,7 @@ Public Class RptSK5103_Out
         ' Rows were added in item-index order; sorting by POSY prints the conditions in POSY order
         ' instead. ImportRow copies each row into the clone, so clearing dtbtitle afterwards
         ' leaves the sorted copy intact.
-        dv2.Sort = dtbSORT
+        dv2.Sort = strSORT
 
         For Each dr2 As DataRowView In dv2
             dtbSORT2.ImportRow(dr2.Row)
@@ -997,7 +997,7 @@ Public Class RptSK5103_Out
 
     End Sub
 
-    Private Sub subdtbTilet_New_Set(ByRef dtbtitle As DataTable)
+    Private Sub subdtbTitle_New_Set(ByRef dtbtitle As DataTable)
         ' Clear removes rows only; the columns are added every time. Calling this twice on the
         ' same table therefore throws a duplicate-column error, so it must get a fresh table.
         dtbtitle.Clear()
@@ -1023,7 +1023,7 @@ Public Class RptSK5103_Out
     ''' <summary>
     '''     検索条件格納処理
     ''' </summary>
-    ''' <param name="dtbTitle">tilet格納テーブル</param>
+    ''' <param name="dtbTitle">title格納テーブル</param>
     ''' <param name="intJ">主キー対索引行No</param>
     ''' -----------------------------------------------------------------------------
     Private Sub Sub検索条件格納(ByRef dtbTitle As DataTable, ByRef intJ As Integer)

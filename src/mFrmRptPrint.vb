@@ -8,7 +8,7 @@ Partial Public Class mFrmRptPrint
     Private Const mstrPGMID As String = "mFrmRptPrint"
     Delegate Sub CreatereportDelegate()
 
-    Private Sub mFrmRptPrint_get_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub mFrmRptPrint_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' Get the sequence number once, before the branch, so each output's log line shows the
         ' number for that run.
@@ -19,7 +19,7 @@ Partial Public Class mFrmRptPrint
             Case 1 'プレビュー
                 ' The STA thread only calls Invoke, so the report still runs on the UI thread. The
                 ' log line below is written without waiting for the preview.
-                Dim th As New Thread(AddressOf Thread1)
+                Dim th As New Thread(AddressOf subInvokeCreateRun)
                 th.IsBackground = True
                 th.SetApartmentState(ApartmentState.STA)
                 th.Start()
@@ -27,10 +27,10 @@ Partial Public Class mFrmRptPrint
 
             Case 2 '即印字
 
-                Dim gobjReport1 As New RptSK5103_Out
-                Dim Printrstu As Boolean = False 'プリントセット時は、Trueへ
+                Dim objReport As New RptSK5103_Out
+                Dim blnPrinterFound As Boolean = False 'プリントセット時は、Trueへ
 
-                Viewer1.Document = gobjReport1.Document
+                Viewer1.Document = objReport.Document
 
                 '２重起動時は、ini上の値にて起動する。
                 If gstrPrinterNm.Trim = "" Then
@@ -41,25 +41,25 @@ Partial Public Class mFrmRptPrint
 
                 ' A blank printer or "NON" takes the same print call as the fallback further down.
                 If gstrIniプリンター = "" Or gstrIniプリンター = "NON" Then
-                    gobjReport1.Run(False)
-                    gobjReport1.Document.Print(True, True, False)
+                    objReport.Run(False)
+                    objReport.Document.Print(True, True, False)
                 Else
                     ' The name must match an installed printer exactly. If nothing matches,
-                    ' Printrstu stays False and the report prints as if no printer were set.
+                    ' blnPrinterFound stays False and the report prints as if no printer were set.
                     For Each printName As String In System.Drawing.Printing.PrinterSettings.InstalledPrinters
                         If printName = gstrIniプリンター Then
                             ' Set the printer before Run, so the pages are laid out for that
                             ' printer.
-                            gobjReport1.Document.Printer.PrinterName = gstrIniプリンター
-                            gobjReport1.Run(False)
-                            gobjReport1.Document.Print(False, False, False)
-                            Printrstu = True
+                            objReport.Document.Printer.PrinterName = gstrIniプリンター
+                            objReport.Run(False)
+                            objReport.Document.Print(False, False, False)
+                            blnPrinterFound = True
                             Exit For
                         End If
                     Next
-                    If Printrstu = False Then
-                        gobjReport1.Run(False)
-                        gobjReport1.Document.Print(True, True, False)
+                    If blnPrinterFound = False Then
+                        objReport.Run(False)
+                        objReport.Document.Print(True, True, False)
                     End If
                 End If
 
@@ -80,7 +80,7 @@ Partial Public Class mFrmRptPrint
 
     End Sub
 
-    Private Sub Thread1()
+    Private Sub subInvokeCreateRun()
         Viewer1.Invoke(New CreatereportDelegate(AddressOf subCreateRun))
     End Sub
 
@@ -96,7 +96,7 @@ Partial Public Class mFrmRptPrint
         End If
     End Sub
 
-    Private Sub rptmFrmRptPrint_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub mFrmRptPrint_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
 
         With Me
             .StartPosition = FormStartPosition.CenterScreen
@@ -152,7 +152,7 @@ Partial Public Class mFrmRptPrint
 
     End Sub
 
-    Private Sub virPrtViewer_ToolClick(ByVal sender As Object, ByVal e As DataDynamics.ActiveReports.Toolbar.ToolClickEventArgs) Handles Viewer1.ToolClick
+    Private Sub Viewer1_ToolClick(ByVal sender As Object, ByVal e As DataDynamics.ActiveReports.Toolbar.ToolClickEventArgs) Handles Viewer1.ToolClick
 
         With e
 

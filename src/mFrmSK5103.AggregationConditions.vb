@@ -442,14 +442,14 @@ Partial Public Class mFrmSK5103
 
         'gFrmプリント範囲からデータの一覧を取得
 
-        Dim mintCnt_Max As Integer  '最大メニュー数
+        Dim intCnt_Max As Integer  '最大メニュー数
         Dim inti As Integer         '汎用カウンタ
 
         Dim intCnt As Integer        'カウンタ
 
         ' The loop bound comes from the selection screen's own count; with 0, no codes are
         ' collected.
-        mintCnt_Max = gFrmプリント範囲.gFrm店舗選択.mintTenpo_Max   '最大数
+        intCnt_Max = gFrmプリント範囲.gFrm店舗選択.mintTenpo_Max   '最大数
 
         '選択されたメニュー数を調べる（指定ないとき=0）
 
@@ -464,7 +464,7 @@ Partial Public Class mFrmSK5103
             .mintTENPO_Free_MAX = 0
             .mblnTenpoFree = True
 
-            For inti = 0 To mintCnt_Max - 1
+            For inti = 0 To intCnt_Max - 1
 
                 If gFrmプリント範囲.gFrm店舗選択.mudtTENPO_SET(inti).blnTSEL = True Then
 
@@ -490,12 +490,12 @@ Partial Public Class mFrmSK5103
 
         'gFrmプリント範囲からデータの一覧を取得
 
-        Dim mintCnt_Max As Integer  '最大メニュー数
+        Dim intCnt_Max As Integer  '最大メニュー数
         Dim inti As Integer         '汎用カウンタ
 
         Dim intCnt As Integer        'カウンタ
 
-        mintCnt_Max = gFrmプリント範囲.gFrm部門選択.mintBumon_Max   '最大数
+        intCnt_Max = gFrmプリント範囲.gFrm部門選択.mintBumon_Max   '最大数
 
         '選択されたメニュー数を調べる（指定ないとき=0）
 
@@ -511,7 +511,7 @@ Partial Public Class mFrmSK5103
             .mblnBumonFree = True
 
 
-            For inti = 0 To mintCnt_Max - 1
+            For inti = 0 To intCnt_Max - 1
 
                 If gFrmプリント範囲.gFrm部門選択.mudtBUMON_SET(inti).blnBSEL = True Then
 

@@ -178,7 +178,7 @@ Partial Public Class mFrmSK5103
         Dim dtmDate_w As Date
         Dim intO As Integer
         Dim intID As Integer
-        Dim dtbDateCOnv As DataTable
+        Dim dtbSort As DataTable
         Dim strSortAdd As String
         Dim dtv売上データ As DataView
         Dim drv売上データ As DataRowView
@@ -512,15 +512,15 @@ Fncデータ取得実行_Sort:
         ' Clone copies the schema and primary key but no rows; importing through the sorted view
         ' is what puts the rows in sort order, because setting DataView.Sort never reorders the
         ' table itself.
-        dtbDateCOnv = gdtbMain.Clone
+        dtbSort = gdtbMain.Clone
         dtv売上データ.Sort = strSortAdd
         For Each drv売上データ In dtv売上データ
-            dtbDateCOnv.ImportRow(drv売上データ.Row)
+            dtbSort.ImportRow(drv売上データ.Row)
         Next
         ' The old table is emptied before gdtbMain is pointed at the sorted copy, so anything
         ' still holding the old reference sees no rows.
         gdtbMain.Clear()
-        gdtbMain = dtbDateCOnv
+        gdtbMain = dtbSort
 
         gFrmプリント範囲.CntFP.mcntFPstrMsg = ""
         gFrmプリント範囲.CntFP.cntsubFP_Disp(5)

@@ -354,12 +354,12 @@ Partial Public Class mFrmSK5103
             intROW = .gudtOutTable_1.Rows.Count
 
             For intI = 0 To intROW - 1
-                subRowData_HinabnSyohn_Syori(.gudtOutTable_1.Rows(intI))
+                subRowData_HinbanSyohn_Syori(.gudtOutTable_1.Rows(intI))
             Next
         End With
         Return True
     End Function
-    Private Sub subRowData_HinabnSyohn_Syori(ByVal Row As DataRow)
+    Private Sub subRowData_HinbanSyohn_Syori(ByVal Row As DataRow)
         Dim drSUB As DataRow
         Dim PA(2) As Object
         Dim intBUMON As Integer

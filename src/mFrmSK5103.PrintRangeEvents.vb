@@ -424,9 +424,9 @@ Partial Public Class mFrmSK5103
                             mblnMakerFree_Get = True
                         End If
                     Case 105
-                        If mblnkisetFree_Get = False Then
+                        If mblnKisetuFree_Get = False Then
                             .Sub季節自由選択()
-                            mblnkisetFree_Get = True
+                            mblnKisetuFree_Get = True
                         End If
                     Case Else
                 End Select
