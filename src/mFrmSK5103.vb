@@ -50,7 +50,7 @@ Partial Public Class mFrmSK5103
 
     Private mblnBumonFree_Get As Boolean = False
     Private mblnMakerFree_Get As Boolean = False
-    Private mblnkisetFree_Get As Boolean = False
+    Private mblnKisetuFree_Get As Boolean = False
 
 
     Public Sub New()
@@ -303,7 +303,7 @@ Partial Public Class mFrmSK5103
     End Sub
 
 
-    Private Sub FrmSK5103_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub mFrmSK5103_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
 
         ' A form closed in Load (the layout file could not be read) shows nothing.
         If Me.IsDisposed Then Exit Sub
@@ -312,155 +312,151 @@ Partial Public Class mFrmSK5103
 
 
         '******************************************************************************
-        Dim gFRM_Out As Frmプリント範囲.mFrmプリント範囲
+        AddHandler gFrmプリント範囲.Frmプリント範囲_ShownGo, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_ShownGoEventHandler(AddressOf gFrmプリント範囲_ShownGo)
+        AddHandler gFrmプリント範囲.Frmプリント範囲_Disp_New_Go, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_Disp_New_GoEventHandler(AddressOf gFrmプリント範囲_Disp_New_Go)
+        AddHandler gFrmプリント範囲.Frmプリント範囲_Out, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_OutEventHandler(AddressOf gFrmプリント範囲_Out)    'Frmプリント範囲起動処理
+        AddHandler gFrmプリント範囲.Frmプリント範囲_TxtIn, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_TxtInEventHandler(AddressOf gFrmプリント範囲_TxtIn)    'Frmプリント範囲起動処理
+        AddHandler gFrmプリント範囲.Frmプリント範囲_Lost, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_LostEventHandler(AddressOf gFrmプリント範囲_Lost)
+        AddHandler gFrmプリント範囲.Frmプリント範囲_Got, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_GotEventHandler(AddressOf gFrmプリント範囲_Got)
+        AddHandler gFrmプリント範囲.Frmプリント範囲_Txtchg, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_TxtchgEventHandler(AddressOf gFrmプリント範囲_TxtChg)
+        AddHandler gFrmプリント範囲.Frmプリント範囲_Rbn1Chg, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_Rbn1ChgEventHandler(AddressOf gFrmプリント範囲_Rbn1Chg)
+        AddHandler gFrmプリント範囲.Frmプリント範囲_Rbn2Chg, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_Rbn2ChgEventHandler(AddressOf gFrmプリント範囲_Rbn2Chg)
+        AddHandler gFrmプリント範囲.Frmプリント範囲_Rbn3Chg, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_Rbn3ChgEventHandler(AddressOf gFrmプリント範囲_Rbn3Chg)
+        AddHandler gFrmプリント範囲.Frmプリント範囲_Chk1Chg, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_Chk1ChgEventHandler(AddressOf gFrmプリント範囲_Chk1Chg)
+        AddHandler gFrmプリント範囲.Frmプリント範囲_Chk2chg, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_Chk2chgEventHandler(AddressOf gFrmプリント範囲_Chk2Chg)
 
-        gFRM_Out = gFrmプリント範囲
-
-        AddHandler gFRM_Out.Frmプリント範囲_ShownGo, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_ShownGoEventHandler(AddressOf gFrmプリント範囲_ShownGo)
-        AddHandler gFRM_Out.Frmプリント範囲_Disp_New_Go, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_Disp_New_GoEventHandler(AddressOf gFrmプリント範囲_Disp_New_Go)
-        AddHandler gFRM_Out.Frmプリント範囲_Out, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_OutEventHandler(AddressOf gFrmプリント範囲_Out)    'Frmプリント範囲起動処理
-        AddHandler gFRM_Out.Frmプリント範囲_TxtIn, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_TxtInEventHandler(AddressOf gFrmプリント範囲_TxtIn)    'Frmプリント範囲起動処理
-        AddHandler gFRM_Out.Frmプリント範囲_Lost, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_LostEventHandler(AddressOf gFrmプリント範囲_Lost)
-        AddHandler gFRM_Out.Frmプリント範囲_Got, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_GotEventHandler(AddressOf gFrmプリント範囲_Got)
-        AddHandler gFRM_Out.Frmプリント範囲_Txtchg, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_TxtchgEventHandler(AddressOf gFrmプリント範囲_TxtChg)
-        AddHandler gFRM_Out.Frmプリント範囲_Rbn1Chg, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_Rbn1ChgEventHandler(AddressOf gFrmプリント範囲_Rbn1Chg)
-        AddHandler gFRM_Out.Frmプリント範囲_Rbn2Chg, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_Rbn2ChgEventHandler(AddressOf gFrmプリント範囲_Rbn2Chg)
-        AddHandler gFRM_Out.Frmプリント範囲_Rbn3Chg, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_Rbn3ChgEventHandler(AddressOf gFrmプリント範囲_Rbn3Chg)
-        AddHandler gFRM_Out.Frmプリント範囲_Chk1Chg, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_Chk1ChgEventHandler(AddressOf gFrmプリント範囲_Chk1Chg)
-        AddHandler gFRM_Out.Frmプリント範囲_Chk2chg, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_Chk2chgEventHandler(AddressOf gFrmプリント範囲_Chk2Chg)
-
-        gFRM_Out.mstr画面定義_File = mstr画面定義_File
+        gFrmプリント範囲.mstr画面定義_File = mstr画面定義_File
 
         '*************************************
-        ReDim gFRM_Out.gudtCommandData(gudtCommandData.Length)
+        ReDim gFrmプリント範囲.gudtCommandData(gudtCommandData.Length)
         ' This assignment replaces the array just sized by ReDim.
-        gFRM_Out.gudtCommandData = gudtCommandData
-        ReDim gFRM_Out.gudtチェックボックス項目Data(gudtチェックボックス項目Data.Length)
-        gFRM_Out.gudtチェックボックス項目Data = gudtチェックボックス項目Data
-        ReDim gFRM_Out.gudtラジオボックス項目Data(gudtラジオボックス項目Data.Length)
-        gFRM_Out.gudtラジオボックス項目Data = gudtラジオボックス項目Data
-        ReDim gFRM_Out.gudt項目Data(gudt項目Data.Length)
-        gFRM_Out.gudt項目Data = gudt項目Data
+        gFrmプリント範囲.gudtCommandData = gudtCommandData
+        ReDim gFrmプリント範囲.gudtチェックボックス項目Data(gudtチェックボックス項目Data.Length)
+        gFrmプリント範囲.gudtチェックボックス項目Data = gudtチェックボックス項目Data
+        ReDim gFrmプリント範囲.gudtラジオボックス項目Data(gudtラジオボックス項目Data.Length)
+        gFrmプリント範囲.gudtラジオボックス項目Data = gudtラジオボックス項目Data
+        ReDim gFrmプリント範囲.gudt項目Data(gudt項目Data.Length)
+        gFrmプリント範囲.gudt項目Data = gudt項目Data
 
         gHeaderTitle = gudt項目Data(0).mstrMemo1.TrimEnd
         ' Both full-width and half-width spaces are removed for the caption, so "品番別 ﾍﾞｽﾄ" becomes
         ' gstrPGMID & "品番別ﾍﾞｽﾄ".
-        gFRM_Out.Text = gstrPGMID & Replace(Replace(gHeaderTitle, "　", ""), " ", "")
+        gFrmプリント範囲.Text = gstrPGMID & Replace(Replace(gHeaderTitle, "　", ""), " ", "")
 
         '******************************************************************************
 
-        gFRM_Out.CntHP.mcntHP_Init()
+        gFrmプリント範囲.CntHP.mcntHP_Init()
 
-        gFRM_Out.CntHP.mcntHP_NAME(0) = gHeaderTitle
-        gFRM_Out.CntHP.mcntHP_NAME(1) = gstrName
-        gFRM_Out.CntHP.mcntHP_NAME(2) = gstrVER
-        gFRM_Out.CntHP.mcntHP_NAME(3) = "店舗番号:"
+        gFrmプリント範囲.CntHP.mcntHP_NAME(0) = gHeaderTitle
+        gFrmプリント範囲.CntHP.mcntHP_NAME(1) = gstrName
+        gFrmプリント範囲.CntHP.mcntHP_NAME(2) = gstrVER
+        gFrmプリント範囲.CntHP.mcntHP_NAME(3) = "店舗番号:"
         ' "####0" drops leading zeros but keeps at least one digit: 12 shows as "12" and 0 as "0".
-        gFRM_Out.CntHP.mcntHP_NAME(4) = Format(gintIni店舗, "####0")
-        gFRM_Out.CntHP.mcntHP_NAME(5) = "端末番号:"
-        gFRM_Out.CntHP.mcntHP_NAME(6) = Format(gintIni端末, "####0")
-        gFRM_Out.CntHP.mcntHP_NAME(7) = "担当者:"  '2011.08.07
-        gFRM_Out.CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "####0")
+        gFrmプリント範囲.CntHP.mcntHP_NAME(4) = Format(gintIni店舗, "####0")
+        gFrmプリント範囲.CntHP.mcntHP_NAME(5) = "端末番号:"
+        gFrmプリント範囲.CntHP.mcntHP_NAME(6) = Format(gintIni端末, "####0")
+        gFrmプリント範囲.CntHP.mcntHP_NAME(7) = "担当者:"  '2011.08.07
+        gFrmプリント範囲.CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "####0")
 
         ' Slot 11 gets a printer only when the layout file gives a non-blank one. Xmlプリンター must
         ' not be Nothing, or Trim throws.
         If Len(mXml画面定義.Xmlプリンター.Trim) > 0 Then       '2012.12.11
-            gFRM_Out.CntHP.mcntHP_NAME(11) = mXml画面定義.Xmlプリンター '2011.10.21
+            gFrmプリント範囲.CntHP.mcntHP_NAME(11) = mXml画面定義.Xmlプリンター '2011.10.21
         End If   '2012.11.12
 
-        gFRM_Out.CntHP.mcntHP_Disp()
+        gFrmプリント範囲.CntHP.mcntHP_Disp()
 
-        gFRM_Out.CntFP.mcntFP_Init()
+        gFrmプリント範囲.CntFP.mcntFP_Init()
 
-        gFRM_Out.CntFP.mcntFPintF_FUNC(0) = True
-        gFRM_Out.CntFP.mcntFPintF_FUNC(C_F終了) = True
-        gFRM_Out.CntFP.mcntFPstrL_NAME(C_F終了) = "F1"
-        gFRM_Out.CntFP.mcntFPstrB_NAME(C_F終了) = "終了"
+        gFrmプリント範囲.CntFP.mcntFPintF_FUNC(0) = True
+        gFrmプリント範囲.CntFP.mcntFPintF_FUNC(C_F終了) = True
+        gFrmプリント範囲.CntFP.mcntFPstrL_NAME(C_F終了) = "F1"
+        gFrmプリント範囲.CntFP.mcntFPstrB_NAME(C_F終了) = "終了"
 
-        gFRM_Out.CntFP.mcntFPcolBColor(C_F終了) = Color.LightCoral
-        gFRM_Out.CntFP.mcntFPcolFColor(C_F終了) = Color.Black         '2013.05.13
-        gFRM_Out.CntFP.mcntFPintF_FUNC(C_F中止) = False
-        gFRM_Out.CntFP.mcntFPstrL_NAME(C_F中止) = "F3"
-        gFRM_Out.CntFP.mcntFPstrB_NAME(C_F中止) = "中止"
+        gFrmプリント範囲.CntFP.mcntFPcolBColor(C_F終了) = Color.LightCoral
+        gFrmプリント範囲.CntFP.mcntFPcolFColor(C_F終了) = Color.Black         '2013.05.13
+        gFrmプリント範囲.CntFP.mcntFPintF_FUNC(C_F中止) = False
+        gFrmプリント範囲.CntFP.mcntFPstrL_NAME(C_F中止) = "F3"
+        gFrmプリント範囲.CntFP.mcntFPstrB_NAME(C_F中止) = "中止"
 
-        gFRM_Out.CntFP.mcntFPcolBColor(C_F中止) = Color.LightPink
-        gFRM_Out.CntFP.mcntFPcolFColor(C_F中止) = Color.Red           '2013.05.13
-        gFRM_Out.CntFP.mcntFPintF_FUNC(C_F印刷) = True
-        gFRM_Out.CntFP.mcntFPstrL_NAME(C_F印刷) = "F5"
-        gFRM_Out.CntFP.mcntFPstrB_NAME(C_F印刷) = "表示"
+        gFrmプリント範囲.CntFP.mcntFPcolBColor(C_F中止) = Color.LightPink
+        gFrmプリント範囲.CntFP.mcntFPcolFColor(C_F中止) = Color.Red           '2013.05.13
+        gFrmプリント範囲.CntFP.mcntFPintF_FUNC(C_F印刷) = True
+        gFrmプリント範囲.CntFP.mcntFPstrL_NAME(C_F印刷) = "F5"
+        gFrmプリント範囲.CntFP.mcntFPstrB_NAME(C_F印刷) = "表示"
 
-        gFRM_Out.CntFP.mcntFPcolBColor(C_F印刷) = gcolB表示           '2012.08.07
-        gFRM_Out.CntFP.mcntFPcolFColor(C_F印刷) = gcolF表示           '2013.05.13
-        gFRM_Out.CntFP.mcntFPintF_FUNC(C_F即印刷) = True
-        gFRM_Out.CntFP.mcntFPstrL_NAME(C_F即印刷) = "F6"
-        gFRM_Out.CntFP.mcntFPstrB_NAME(C_F即印刷) = "即印字"
+        gFrmプリント範囲.CntFP.mcntFPcolBColor(C_F印刷) = gcolB表示           '2012.08.07
+        gFrmプリント範囲.CntFP.mcntFPcolFColor(C_F印刷) = gcolF表示           '2013.05.13
+        gFrmプリント範囲.CntFP.mcntFPintF_FUNC(C_F即印刷) = True
+        gFrmプリント範囲.CntFP.mcntFPstrL_NAME(C_F即印刷) = "F6"
+        gFrmプリント範囲.CntFP.mcntFPstrB_NAME(C_F即印刷) = "即印字"
 
-        gFRM_Out.CntFP.mcntFPcolBColor(C_F即印刷) = gcolB即印字        '2012.08.07
-        gFRM_Out.CntFP.mcntFPcolFColor(C_F即印刷) = gcolF即印字        '2013.05.13
-        gFRM_Out.CntFP.mcntFPintF_FUNC(C_FＰＤＦ) = True
-        gFRM_Out.CntFP.mcntFPstrL_NAME(C_FＰＤＦ) = "F7"
-        gFRM_Out.CntFP.mcntFPstrB_NAME(C_FＰＤＦ) = "ＰＤＦ"
+        gFrmプリント範囲.CntFP.mcntFPcolBColor(C_F即印刷) = gcolB即印字        '2012.08.07
+        gFrmプリント範囲.CntFP.mcntFPcolFColor(C_F即印刷) = gcolF即印字        '2013.05.13
+        gFrmプリント範囲.CntFP.mcntFPintF_FUNC(C_FＰＤＦ) = True
+        gFrmプリント範囲.CntFP.mcntFPstrL_NAME(C_FＰＤＦ) = "F7"
+        gFrmプリント範囲.CntFP.mcntFPstrB_NAME(C_FＰＤＦ) = "ＰＤＦ"
 
-        gFRM_Out.CntFP.mcntFPcolBColor(C_FＰＤＦ) = gcolBＰＤＦ        '2012.08.07
-        gFRM_Out.CntFP.mcntFPcolFColor(C_FＰＤＦ) = gcolFＰＤＦ        '2013.05.13
-        gFRM_Out.CntFP.mcntFPintF_FUNC(C_FＣＳＶ) = True
-        gFRM_Out.CntFP.mcntFPstrL_NAME(C_FＣＳＶ) = "F8"
-        gFRM_Out.CntFP.mcntFPstrB_NAME(C_FＣＳＶ) = "ＣＳＶ"
+        gFrmプリント範囲.CntFP.mcntFPcolBColor(C_FＰＤＦ) = gcolBＰＤＦ        '2012.08.07
+        gFrmプリント範囲.CntFP.mcntFPcolFColor(C_FＰＤＦ) = gcolFＰＤＦ        '2013.05.13
+        gFrmプリント範囲.CntFP.mcntFPintF_FUNC(C_FＣＳＶ) = True
+        gFrmプリント範囲.CntFP.mcntFPstrL_NAME(C_FＣＳＶ) = "F8"
+        gFrmプリント範囲.CntFP.mcntFPstrB_NAME(C_FＣＳＶ) = "ＣＳＶ"
 
-        gFRM_Out.CntFP.mcntFPcolBColor(C_FＣＳＶ) = gcolBＣＳＶ        '2012.08.07
-        gFRM_Out.CntFP.mcntFPcolFColor(C_FＣＳＶ) = gcolFＣＳＶ        '2013.05.13
-        gFRM_Out.CntFP.mcntFPintF_FUNC(9) = False
-        gFRM_Out.CntFP.mcntFPstrL_NAME(9) = "F9"
-        gFRM_Out.CntFP.mcntFPstrB_NAME(9) = "再分析"
+        gFrmプリント範囲.CntFP.mcntFPcolBColor(C_FＣＳＶ) = gcolBＣＳＶ        '2012.08.07
+        gFrmプリント範囲.CntFP.mcntFPcolFColor(C_FＣＳＶ) = gcolFＣＳＶ        '2013.05.13
+        gFrmプリント範囲.CntFP.mcntFPintF_FUNC(9) = False
+        gFrmプリント範囲.CntFP.mcntFPstrL_NAME(9) = "F9"
+        gFrmプリント範囲.CntFP.mcntFPstrB_NAME(9) = "再分析"
 
-        gFRM_Out.CntFP.mcntFPcolBColor(9) = gcolBＣＳＶ        '2012.08.07
-        gFRM_Out.CntFP.mcntFPcolFColor(9) = gcolFＣＳＶ        '2013.05.13
-        gFRM_Out.CntFP.mcntFPintF_FUNC(C_F実行) = False
-        gFRM_Out.CntFP.mcntFPstrL_NAME(C_F実行) = "F12"
-        gFRM_Out.CntFP.mcntFPstrB_NAME(C_F実行) = "実行"
+        gFrmプリント範囲.CntFP.mcntFPcolBColor(9) = gcolBＣＳＶ        '2012.08.07
+        gFrmプリント範囲.CntFP.mcntFPcolFColor(9) = gcolFＣＳＶ        '2013.05.13
+        gFrmプリント範囲.CntFP.mcntFPintF_FUNC(C_F実行) = False
+        gFrmプリント範囲.CntFP.mcntFPstrL_NAME(C_F実行) = "F12"
+        gFrmプリント範囲.CntFP.mcntFPstrB_NAME(C_F実行) = "実行"
 
-        gFRM_Out.CntFP.mcntFPcolBColor(C_F実行) = Color.White
-        gFRM_Out.CntFP.mcntFPcolFColor(C_F実行) = Color.Black        '2013.05.13
-        gFRM_Out.CntFP.mcntFPintF_FUNC(C_F担当) = False
-        gFRM_Out.CntFP.mcntFPstrL_NAME(C_F担当) = "F1 "                '2012.06.21
-        gFRM_Out.CntFP.mcntFPstrB_NAME(C_F担当) = "担当者"                      '2012.08.07   
+        gFrmプリント範囲.CntFP.mcntFPcolBColor(C_F実行) = Color.White
+        gFrmプリント範囲.CntFP.mcntFPcolFColor(C_F実行) = Color.Black        '2013.05.13
+        gFrmプリント範囲.CntFP.mcntFPintF_FUNC(C_F担当) = False
+        gFrmプリント範囲.CntFP.mcntFPstrL_NAME(C_F担当) = "F1 "                '2012.06.21
+        gFrmプリント範囲.CntFP.mcntFPstrB_NAME(C_F担当) = "担当者"                      '2012.08.07   
 
-        gFRM_Out.CntFP.mcntFPcolBColor(C_F担当) = Color.LightGray
-        gFRM_Out.CntFP.mcntFPcolFColor(C_F担当) = Color.Black        '2013.05.13
-        gFRM_Out.CntFP.mcntFPintF_FUNC(C_F設定) = False
+        gFrmプリント範囲.CntFP.mcntFPcolBColor(C_F担当) = Color.LightGray
+        gFrmプリント範囲.CntFP.mcntFPcolFColor(C_F担当) = Color.Black        '2013.05.13
+        gFrmプリント範囲.CntFP.mcntFPintF_FUNC(C_F設定) = False
         ' Index 17, like 13, is 12 above a main key and reuses its label with a trailing space.
-        gFRM_Out.CntFP.mcntFPstrL_NAME(C_F設定) = "F5 "             '2012.06.21
-        gFRM_Out.CntFP.mcntFPstrB_NAME(C_F設定) = "設定"                        '2012.08.07
+        gFrmプリント範囲.CntFP.mcntFPstrL_NAME(C_F設定) = "F5 "             '2012.06.21
+        gFrmプリント範囲.CntFP.mcntFPstrB_NAME(C_F設定) = "設定"                        '2012.08.07
 
-        gFRM_Out.CntFP.mcntFPcolBColor(C_F設定) = Color.LightGray
-        gFRM_Out.CntFP.mcntFPcolFColor(C_F設定) = Color.Black        '2013.05.13
+        gFrmプリント範囲.CntFP.mcntFPcolBColor(C_F設定) = Color.LightGray
+        gFrmプリント範囲.CntFP.mcntFPcolFColor(C_F設定) = Color.Black        '2013.05.13
 
 
         ' This copies the defined flags for keys 1 to 24. The Fkey lines further down then decide
         ' which keys are finally enabled.
         For I = 1 To 24
-            gFRM_Out.Fkey(I) = gFRM_Out.CntFP.mcntFPintF_FUNC(I)
+            gFrmプリント範囲.Fkey(I) = gFrmプリント範囲.CntFP.mcntFPintF_FUNC(I)
         Next I
-        gFRM_Out.CntFP.cntsubFP_Disp(1)
+        gFrmプリント範囲.CntFP.cntsubFP_Disp(1)
 
-        gFRM_Out.mblnChk_Cancel = False
+        gFrmプリント範囲.mblnChk_Cancel = False
 
         ' The staff number is first shown as "####0" and now as "00000", so 12 becomes "00012".
-        gFRM_Out.CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "00000")
-        gFRM_Out.CntHP.mcntHP_Disp()
+        gFrmプリント範囲.CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "00000")
+        gFrmプリント範囲.CntHP.mcntHP_Disp()
 
         ' F3, F13 and F17 are switched on here even though they were defined False above, and F12
         ' is switched off.
-        gFRM_Out.Fkey(C_F終了) = True
-        gFRM_Out.Fkey(C_F中止) = True
-        gFRM_Out.Fkey(C_F印刷) = True
-        gFRM_Out.Fkey(C_F即印刷) = True
-        gFRM_Out.Fkey(C_FＰＤＦ) = True
-        gFRM_Out.Fkey(C_FＣＳＶ) = True
-        gFRM_Out.Fkey(C_F実行) = False
-        gFRM_Out.Fkey(C_F担当) = True
-        gFRM_Out.Fkey(C_F設定) = True
-        gFRM_Out.subFkey_Function()
+        gFrmプリント範囲.Fkey(C_F終了) = True
+        gFrmプリント範囲.Fkey(C_F中止) = True
+        gFrmプリント範囲.Fkey(C_F印刷) = True
+        gFrmプリント範囲.Fkey(C_F即印刷) = True
+        gFrmプリント範囲.Fkey(C_FＰＤＦ) = True
+        gFrmプリント範囲.Fkey(C_FＣＳＶ) = True
+        gFrmプリント範囲.Fkey(C_F実行) = False
+        gFrmプリント範囲.Fkey(C_F担当) = True
+        gFrmプリント範囲.Fkey(C_F設定) = True
+        gFrmプリント範囲.subFkey_Function()
 
 
         Call subCommand_処理()
@@ -468,15 +464,15 @@ Partial Public Class mFrmSK5103
         Call SubMaster_NM_Set()
         ' The default radio choices are set after SubMaster_NM_Set and before ShowDialog, so the
         ' dialog opens with them.
-        gFRM_Out.gudtラジオボックス項目Data(C_ラジオ1).mblnchkNm1_Chk = True
-        gFRM_Out.gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm2_Chk = True
-        gFRM_Out.gudtラジオボックス項目Data(C_ラジオ3).mblnchkNm1_Chk = True
+        gFrmプリント範囲.gudtラジオボックス項目Data(C_ラジオ1).mblnchkNm1_Chk = True
+        gFrmプリント範囲.gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm2_Chk = True
+        gFrmプリント範囲.gudtラジオボックス項目Data(C_ラジオ3).mblnchkNm1_Chk = True
 
         gbln表示完了 = False
 
         ' ShowDialog blocks until the print-range form closes. This form is disabled and tiny, so
         ' that dialog is the only working screen.
-        gFRM_Out.ShowDialog()
+        gFrmプリント範囲.ShowDialog()
 
 
         ' Closing here runs FormClosed, which saves the settings and releases the shared objects.
@@ -484,8 +480,6 @@ Partial Public Class mFrmSK5103
         Me.Enabled = True
         Me.Close() '---'2012.02.22
 
-
-        gFRM_Out = Nothing
     End Sub
 
 
