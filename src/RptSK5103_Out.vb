@@ -322,7 +322,7 @@ Public Class RptSK5103_Out
                 ' integers, formatted as yyyy/mm/dd text so CDate can parse them. A start day
                 ' equal to gintInS_Date gives 1, and the day before gives 2. Any nonzero SSDATE
                 ' must be a real calendar date or CDate throws.
-                lblKOSU.Text = Format(CInt(DateDiff(DateInterval.Day, CDate(Format(CInt(.Item("SSDATE")), "0000/00/00")), CDate(Format(gintInS_Date, "0000/00/00"))) + 1), "#0")
+                lblKOSU.Text = Format(DateDiff(DateInterval.Day, CDate(Format(CInt(.Item("SSDATE")), "0000/00/00")), CDate(Format(gintInS_Date, "0000/00/00"))) + 1, "#0")
             End If
             lblURKEI.Text = Format(CDec(.Item("URKEI")), "#,##0")
             ' A zero URKEI would divide by zero. A zero DKEI is also shown blank rather than as

@@ -190,7 +190,7 @@ Partial Public Class mFrmSK5103
                 ' day as gintInS_Date gives 1, and a first sale the day before gives 2. Both
                 ' values are yyyymmdd integers that the "0000/00/00" mask turns into a date string
                 ' for CDate.
-                strData = strData & CStr(CInt(DateDiff(DateInterval.Day, CDate(Format(CInt(drNew("SSDATE")), "0000/00/00")), CDate(Format(gintInS_Date, "0000/00/00"))) + 1)) & ","
+                strData = strData & (DateDiff(DateInterval.Day, CDate(Format(CInt(drNew("SSDATE")), "0000/00/00")), CDate(Format(gintInS_Date, "0000/00/00"))) + 1) & ","
             End If
 
             ' Stops at the first line that fails to write. Lines already written are not undone.

@@ -161,7 +161,7 @@ Partial Public Class mFrmSK5103
             End With
         End If
 
-        Return (intRTN)
+        Return intRTN
     End Function
 
     '''///***************************************************************************************

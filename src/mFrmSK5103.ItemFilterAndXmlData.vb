@@ -29,15 +29,15 @@ Partial Public Class mFrmSK5103
                 If drwMain Is Nothing Then
                     'キー値が取得できない場合に行追加
                     drwMain = gdtbMain.NewRow
-                    drwMain("SUB") = CType(drwHinban("SUB"), Integer)
-                    drwMain("HINBAN") = CType(drwHinban("HINBAN"), String)
-                    drwMain("KOSU") = CType(drwHinban("KOSU"), Decimal)
-                    drwMain("URKEI") = CType(drwHinban("URKEI"), Decimal)
-                    drwMain("DKEI") = CType(drwHinban("DKEI"), Decimal)
-                    drwMain("MAKER") = CType(drwHinban("MAKER"), Integer)
-                    drwMain("BUMON") = CType(drwHinban("BUMON"), Integer)
-                    drwMain("BUMON_M") = CType(drwHinban("BUMON_M"), Integer)
-                    drwMain("BUMON_S") = CType(drwHinban("BUMON_S"), Integer)
+                    drwMain("SUB") = drwHinban("SUB")
+                    drwMain("HINBAN") = drwHinban("HINBAN")
+                    drwMain("KOSU") = drwHinban("KOSU")
+                    drwMain("URKEI") = drwHinban("URKEI")
+                    drwMain("DKEI") = drwHinban("DKEI")
+                    drwMain("MAKER") = drwHinban("MAKER")
+                    drwMain("BUMON") = drwHinban("BUMON")
+                    drwMain("BUMON_M") = drwHinban("BUMON_M")
+                    drwMain("BUMON_S") = drwHinban("BUMON_S")
                     gdtbMain.Rows.Add(drwMain)
                 End If
             Next ii

@@ -23,7 +23,7 @@ Partial Public Class mFrmSK5103
             intKIKAKCD1 = FncHINBAN_KIKAKCD1_Get(dROW.Item("GMAKER"), dROW.Item("GHINBAN"))
             ' Sort key made from department and KIKAKCD1, for example 12 * 1000 + 345 = 12345. The
             ' two parts stay apart only while KIKAKCD1 is below 1000.
-            gItemData.intSub = ((intBUMON * 1000)) + intKIKAKCD1
+            gItemData.intSub = (intBUMON * 1000) + intKIKAKCD1
         Else
             'メーカーキーをセット
             gItemData.intSub = dROW.Item("GMAKER")

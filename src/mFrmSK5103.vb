@@ -221,9 +221,9 @@ Partial Public Class mFrmSK5103
         ' CInt and CLng throw on an empty or non-numeric setting, which stops Load.
         gintIni会社 = CInt(gobjCommDB.Xml初期設定.Xml会社)
         gintIni店舗 = CInt(gobjCommDB.Xml初期設定.Xml店舗)
-        gstrIni名称 = (gobjCommDB.Xml初期設定.Xml名称)
+        gstrIni名称 = gobjCommDB.Xml初期設定.Xml名称
         gintIni端末 = CInt(gobjCommDB.Xml初期設定.Xml端末)
-        gstrIni端末名称 = (gobjCommDB.Xml初期設定.Xml端末名称)
+        gstrIni端末名称 = gobjCommDB.Xml初期設定.Xml端末名称
         glngIni担当者 = CLng(gobjCommDB.Xml初期設定.Xml担当者)
 
         gintInt複数起動 = CInt(gobjCommDB.Xml初期設定.Xml複数起動)
