@@ -185,14 +185,13 @@ Partial Public Class mFrmSK5103
 
         blnRET = True
         bln処理 = True
-        'キャンセルボタン縺蚌??
         With gobjCommDB
             If .FncGET_MSG(37, 37) = True Then
                 gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
             End If
             gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
         End With
-        'プログレスバー初期縺ｮ設?
+        'プログレスバー初期の設定
         gFrmプリント範囲.CntFP.mcntFPintPbar(0) = 12
         gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 1
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)
@@ -226,7 +225,7 @@ Partial Public Class mFrmSK5103
         ' Both ends are set to the From date, so the week, month and year ranges below are the
         ' ones around the From date; the To date is used only by type 6.
         gobj日付管理.mintEndDate = gintInS_Date
-        '取得期間範囲還??
+        '取得期間範囲
         gobj日付管理.Fnc日付範囲取得()
         gobj日付管理.Fnc年月範囲取得()
 
@@ -257,7 +256,7 @@ Partial Public Class mFrmSK5103
         gintTS_Date = gintS_Date
         gintTE_Date = gintE_Date
 
-        'プログレスバー進捗度設?
+        'プログレスバー進捗度設定
         gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 2
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)
 
@@ -270,7 +269,7 @@ Partial Public Class mFrmSK5103
         '-->FncStdUriage_Get()でgdtbMAINSUbにデータ出力が無いとエラー
         'FncHINBAN_ReComp() はサブ合計と売上日計の時には不要
         '****************************************************************************
-        'プログレスバー進捗度設?
+        'プログレスバー進捗度設定
         If blnRET = True Then
             gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 3
             gFrmプリント範囲.CntFP.cntsubFP_Disp(6)
@@ -301,7 +300,7 @@ Partial Public Class mFrmSK5103
         '-->SK5103共通部分
         '****************************************************************************
         If blnRET = True Then
-            'プログレスバー進捗度設?
+            'プログレスバー進捗度設定
             gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 5
             gFrmプリント範囲.CntFP.cntsubFP_Disp(6)
 
@@ -324,7 +323,7 @@ Partial Public Class mFrmSK5103
             With gFrm集計明細
                 For intID = 0 To 3
                     '集計処理
-                    'プログレスバー進捗度設?
+                    'プログレスバー進捗度設定
                     gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 6 + intID
                     gFrmプリント範囲.CntFP.cntsubFP_Disp(6)
                     ' The yyyyMMdd integer is formatted with slashes so CDate can parse it; intID
@@ -332,7 +331,7 @@ Partial Public Class mFrmSK5103
                     dtmDate_w = CDate(Format(intO, "0000/00/00")).AddDays(intID * 7 * -1)
                     gobj日付管理.mintStartDate = CInt(Format(dtmDate_w, "yyyyMMdd"))
                     gobj日付管理.mintEndDate = CInt(Format(dtmDate_w, "yyyyMMdd"))
-                    '取得期間範囲還??
+                    '取得期間範囲
                     gobj日付管理.Fnc日付範囲取得()
                     gobj日付管理.Fnc年月範囲取得()
                     ' Each pass uses the week range that contains the stepped date, whatever the
@@ -384,7 +383,7 @@ Partial Public Class mFrmSK5103
         End If
 
         If blnRET = True Then
-            'プログレスバー進捗度設?
+            'プログレスバー進捗度設定
             gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 10
             gFrmプリント範囲.CntFP.cntsubFP_Disp(6)
 
@@ -447,7 +446,7 @@ Partial Public Class mFrmSK5103
             End With
         End If
         If blnRET = True Then
-            'プログレスバー進捗度設?
+            'プログレスバー進捗度設定
             gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 11
             gFrmプリント範囲.CntFP.cntsubFP_Disp(6)
 
@@ -496,7 +495,7 @@ Partial Public Class mFrmSK5103
         End If
 
 Fncデータ取得実行_Sort:
-        'プログレスバー進捗度設?
+        'プログレスバー進捗度設定
         gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 12
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)
         '-->金額によるソート並べ替え
@@ -543,7 +542,7 @@ Fncデータ取得実行_Sort:
         Dim hinbandrow As DataRowView
         Dim sub_dr As DataRow
 
-        ' This must rank on the same keys as the final sort at 471, apart from the last
+        ' This must rank on the same keys as the final sort in Fncデータ取得実行, apart from the last
         ' tie-breaker.
         If gintRbn1_Type = 1 Then
             strsort = " SUB , URKEI DESC , KOSU DESC "
@@ -594,7 +593,7 @@ Fncデータ取得実行_Sort:
             ArrKeys(0) = CInt(sub_dr.Item("SUB"))
             ArrKeys(1) = CStr(sub_dr.Item("HINBAN"))
             ' Rows.Find with two values needs gdtbHinban to have a two-column primary key in SUB,
-            ' HINBAN order; Clone at 512 carries that key over.
+            ' HINBAN order; the Clone above carries that key over.
             drwExistSubHinban = gdtbHinban.Rows.Find(ArrKeys)
             If drwExistSubHinban Is Nothing Then
                 gdtbSub.Rows.Remove(sub_dr)
