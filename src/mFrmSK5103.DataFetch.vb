@@ -111,7 +111,7 @@ Partial Public Class mFrmSK5103
     ''' <history>
     '''</history>
     '''///***************************************************************************************
-    Private Function subPDFFile_Out() As Integer
+    Private Function fncPDFFile_Out() As Integer
         Dim strFILE As String          ' PDFファイル名
         Dim intRTN As Integer
 

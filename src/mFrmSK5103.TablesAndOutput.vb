@@ -536,7 +536,7 @@ Partial Public Class mFrmSK5103
 
                                 ' A return of 0 is taken as success and leads on to the preview.
                                 ' Any other value skips the preview and leaves message 28 showing.
-                                intRtn = subPDFFile_Out()
+                                intRtn = fncPDFFile_Out()
 
                                 If intRtn = 0 Then
 
@@ -545,8 +545,7 @@ Partial Public Class mFrmSK5103
                                     pfrmPreview.Dispose()
                                     pfrmPreview = Nothing
                                 Else
-                                    ' Exit Select leaves only the Case. The End With and the final
-                                    ' assignment to e still run.
+                                    ' Exit Select leaves only the Case.
                                     Exit Select
                                 End If
                             End If
@@ -586,9 +585,6 @@ Partial Public Class mFrmSK5103
             End Select
 
         End With
-        ' e is passed ByVal, so this assignment changes only the local copy and the caller's value
-        ' stays as it was.
-        e = 0
     End Sub
 
 End Class
