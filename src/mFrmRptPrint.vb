@@ -6,7 +6,7 @@ Imports System.Threading
 Partial Public Class mFrmRptPrint
 
     Private Const mstrPGMID As String = "mFrmRptPrint"
-    Delegate Sub CreatereportDelegate()
+    Delegate Sub CreateReportDelegate()
 
     Private Sub mFrmRptPrint_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
@@ -81,7 +81,7 @@ Partial Public Class mFrmRptPrint
     End Sub
 
     Private Sub subInvokeCreateRun()
-        Viewer1.Invoke(New CreatereportDelegate(AddressOf subCreateRun))
+        Viewer1.Invoke(New CreateReportDelegate(AddressOf subCreateRun))
     End Sub
 
     Private Sub subCreateRun()

@@ -11,7 +11,7 @@ Partial Public Class mFrmSK5103
 
         Dim intRowCount As Integer
         Dim intCnt_Row As Integer
-        Dim intBumon As Integer, intBumon_M As Integer, intBumon_S As Integer
+        Dim intBumon_M As Integer, intBumon_S As Integer
         Dim drNew As DataRow
         Dim strData As String
 
@@ -19,12 +19,10 @@ Partial Public Class mFrmSK5103
         intCnt_Row = 0
         intBumon_M = 0
 
-        With gFrmプリント範囲
-            ' The progress maximum is the last row index, matching the value set on each pass
-            ' below. With no rows the loop body never runs.
-            gFrmプリント範囲.CntFP.mcntFPintPbar(0) = intRowCount - 1
-            gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 0
-        End With
+        ' The progress maximum is the last row index, matching the value set on each pass
+        ' below. With no rows the loop body never runs.
+        gFrmプリント範囲.CntFP.mcntFPintPbar(0) = intRowCount - 1
+        gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 0
 
         '----- 変数初期化 -----
         fncCSV_Write_Item = True

@@ -176,7 +176,7 @@ Partial Public Class mFrmSK5103
     Private Function Fncデータ取得実行() As Boolean
         Dim blnRET As Boolean
         Dim dtmDate_w As Date
-        Dim intO As Integer
+        Dim int基準日 As Integer
         Dim intID As Integer
         Dim dtbSort As DataTable
         Dim strSortAdd As String
@@ -315,9 +315,9 @@ Partial Public Class mFrmSK5103
                 Case 6
                     ' The base date for the four weeks is the To date in type 6 and the From date
                     ' otherwise.
-                    intO = CInt(Replace(gFrmプリント範囲.txt日付To.Text, "/", ""))
+                    int基準日 = CInt(Replace(gFrmプリント範囲.txt日付To.Text, "/", ""))
                 Case Else
-                    intO = CInt(Replace(gFrmプリント範囲.txt日付From.Text, "/", ""))
+                    int基準日 = CInt(Replace(gFrmプリント範囲.txt日付From.Text, "/", ""))
             End Select
 
             With gFrm集計明細
@@ -328,7 +328,7 @@ Partial Public Class mFrmSK5103
                     gFrmプリント範囲.CntFP.cntsubFP_Disp(6)
                     ' The yyyyMMdd integer is formatted with slashes so CDate can parse it; intID
                     ' 0 to 3 steps back 0, 7, 14 and 21 days, one week per pass.
-                    dtmDate_w = CDate(Format(intO, "0000/00/00")).AddDays(intID * 7 * -1)
+                    dtmDate_w = CDate(Format(int基準日, "0000/00/00")).AddDays(intID * 7 * -1)
                     gobj日付管理.mintStartDate = CInt(Format(dtmDate_w, "yyyyMMdd"))
                     gobj日付管理.mintEndDate = CInt(Format(dtmDate_w, "yyyyMMdd"))
                     '取得期間範囲

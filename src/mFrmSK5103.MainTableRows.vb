@@ -252,7 +252,6 @@ Partial Public Class mFrmSK5103
     Private Function FncTANAKAN_Zaiko_Siire_Set() As Boolean
         Dim dRow As DataRow
         Dim i As Integer
-        Dim intTENPO As Integer
         Dim intBUMON As Integer
         Dim intKIKAKCD1 As Integer
         Dim intROWS As Integer

@@ -552,9 +552,7 @@ Partial Public Class mFrmSK5103
                         Else
                             ' When the data fetch fails in PDF mode, the message is emptied and
                             ' redrawn; the other modes leave it as it is.
-                            With gobjCommDB
-                                gFrmプリント範囲.CntFP.mcntFPstrMsg = ""
-                            End With
+                            gFrmプリント範囲.CntFP.mcntFPstrMsg = ""
 
                             .CntFP.cntsubFP_Disp(5)
                             Exit Select
