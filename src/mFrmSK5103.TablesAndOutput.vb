@@ -259,25 +259,25 @@ Partial Public Class mFrmSK5103
 
         ' Upper bound 3 gives four key columns. gdtbMAINSub therefore holds one row per distinct
         ' SUB, HINBAN, COLOR and SIZE combination.
-        Dim colThese(3) As DataColumn      'プライマリーキー定義用
+        Dim pfcolMainSub(3) As DataColumn      'プライマリーキー定義用
 
         '定義
         'プライマリーキーを登録
-        colThese(0) = ModSK5103_Main.gdtbMAINSub.Columns.Add("SUB", GetType(Int32))
+        pfcolMainSub(0) = ModSK5103_Main.gdtbMAINSub.Columns.Add("SUB", GetType(Int32))
         ModSK5103_Main.gdtbMAINSub.Columns("SUB").DefaultValue = 0
 
-        colThese(1) = ModSK5103_Main.gdtbMAINSub.Columns.Add("HINBAN", GetType(String))
+        pfcolMainSub(1) = ModSK5103_Main.gdtbMAINSub.Columns.Add("HINBAN", GetType(String))
         ModSK5103_Main.gdtbMAINSub.Columns("HINBAN").DefaultValue = ""
 
-        colThese(2) = ModSK5103_Main.gdtbMAINSub.Columns.Add("COLOR", GetType(Int32))
+        pfcolMainSub(2) = ModSK5103_Main.gdtbMAINSub.Columns.Add("COLOR", GetType(Int32))
         ModSK5103_Main.gdtbMAINSub.Columns("COLOR").DefaultValue = 0
 
-        colThese(3) = ModSK5103_Main.gdtbMAINSub.Columns.Add("SIZE", GetType(Int32))
+        pfcolMainSub(3) = ModSK5103_Main.gdtbMAINSub.Columns.Add("SIZE", GetType(Int32))
         ModSK5103_Main.gdtbMAINSub.Columns("SIZE").DefaultValue = 0
 
         ' Because all four columns are the key, a repeated colour and size for the same SUB and
         ' HINBAN is rejected rather than stored twice.
-        ModSK5103_Main.gdtbMAINSub.PrimaryKey = colThese
+        ModSK5103_Main.gdtbMAINSub.PrimaryKey = pfcolMainSub
 
         'レコード登録
         ModSK5103_Main.gdtbMAINSub.Columns.Add("COUNT", GetType(Int32))
